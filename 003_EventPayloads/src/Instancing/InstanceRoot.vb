@@ -1,0 +1,37 @@
+#Disable Warning
+Namespace Instancing
+Friend Class InstanceRoot
+    Inherits ContextBase
+
+    Public Sub New()
+    End Sub
+
+    Friend Shared Function Instance() As ContextBase
+        ' Cast always succeeds: InstanceRoot inherits ContextBase.
+        Return DirectCast(InstanceRoot.InstanceHolder.GetInstance(), ContextBase)
+    End Function
+
+    Public Function CreateMapping(ByVal e As String, ByVal o As String) As IStringPair
+        Return New StringPair(e, o)
+    End Function
+
+    Private Class InstanceHolder
+        Private Shared instance As InstanceRoot
+
+        Public Sub New()
+        End Sub
+
+        ''' <summary>
+        ''' Runs once, on first use of InstanceHolder, so the instance is built lazily.
+        ''' </summary>
+        Shared Sub New()
+            instance = New InstanceRoot()
+        End Sub
+
+        Friend Shared Function GetInstance() As Object
+            Return instance
+        End Function
+    End Class
+End Class
+End Namespace
+#Enable Warning
