@@ -45,12 +45,12 @@ Partial Public Class frmProfileSettings
 
                 If cboProfileVideoDimensions.Text.Equals("CUSTOM") Then
 
-                    _videoCodecSettings.VideoSize = tbxProfileWidth.Text & "x" & tbxProfileHeight.Text
+                    _videoCodecSettings.VideoSize = tbxProfileWidth.Text & ResourceStrings.profileDimensionsSeperator & tbxProfileHeight.Text
 
                     ' "CUSTOM" is the last item, so inserting at Count - 1 keeps it last. With
-                    ' width 720 and height 480 the new item is "720x480".
-                    cboProfileVideoDimensions.Items.Insert(cboProfileVideoDimensions.Items.Count - 1, tbxProfileWidth.Text & "x" & tbxProfileHeight.Text)
-                    cboProfileVideoDimensions.SelectedItem = (tbxProfileWidth.Text & "x" & tbxProfileHeight.Text)
+                    ' width 720 and height 480 the new item is "720 x 480".
+                    cboProfileVideoDimensions.Items.Insert(cboProfileVideoDimensions.Items.Count - 1, tbxProfileWidth.Text & ResourceStrings.profileDimensionsSeperator & tbxProfileHeight.Text)
+                    cboProfileVideoDimensions.SelectedItem = (tbxProfileWidth.Text & ResourceStrings.profileDimensionsSeperator & tbxProfileHeight.Text)
 
                 Else
 
@@ -245,7 +245,7 @@ Partial Public Class frmProfileSettings
                 Else
                     profileOptions.isKeepSource = False
                     profileOptions.isCustomSelected = True
-                    currsettng.videoSize = tbxProfileWidth.Text & "x" & tbxProfileHeight.Text
+                    currsettng.videoSize = tbxProfileWidth.Text & ResourceStrings.profileDimensionsSeperator & tbxProfileHeight.Text
                     currsettng.KeepDVDDimension = False
                 End If
 

@@ -146,7 +146,7 @@ Partial Public Class frmProfileSettings
 #Region "Form Load Event"
 
 
-    Private Sub OnFormLoaded(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnFormLoaded(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
 
         IsInitializing = False
         ' The scale must be computed before the width and height below are set.

@@ -326,8 +326,9 @@ Partial Public Class frmProfileSettings
 
         Dim width As Integer
         Dim height As Integer
-        ' The custom entry carries no numbers, so the textboxes keep what the user typed.
-        If Not cboProfileVideoDimensions.SelectedItem.Equals(_customVideoDimensions) Then
+        ' The custom entry carries no numbers, so the textboxes keep what the user typed. Nor does
+        ' an empty selection, which Mono makes when a size that is not listed is selected.
+        If cboProfileVideoDimensions.SelectedItem IsNot Nothing AndAlso Not cboProfileVideoDimensions.SelectedItem.Equals(_customVideoDimensions) Then
             Dim startIndex As Integer = cboProfileVideoDimensions.Text.IndexOf("x")
 
             ' The text must read "W x H", or "W x H @ ...p" when it ends in "p"; e.g. "1280 x 720
@@ -462,7 +463,7 @@ Partial Public Class frmProfileSettings
         'If not, add new value to the box and set it the selected item
 
         'determine if the custom option on the dropdown list
-        Me.cboProfileVideoDimensions.SelectedItem = Me.tbxProfileWidth.Text & "x" & Me.tbxProfileHeight.Text
+        Me.cboProfileVideoDimensions.SelectedItem = Me.tbxProfileWidth.Text & ResourceStrings.profileDimensionsSeperator & Me.tbxProfileHeight.Text
 
         'if the customized value is not found then...
         If IsNothing(cboProfileVideoDimensions.SelectedItem) Then

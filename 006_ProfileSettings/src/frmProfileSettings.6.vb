@@ -17,8 +17,9 @@ Partial Public Class frmProfileSettings
                 Return 0
             End If
 
+            ' A size sorts before an item without "x", so "CUSTOM" stays last.
             If Not y.ToString.Contains("x") Then
-                Return 1
+                Return -1
             End If
 
             Dim parts() As String
@@ -32,7 +33,7 @@ Partial Public Class frmProfileSettings
                 Dim strY As String = parts(0)
                 Dim intY As Integer = strY.Trim(Chr(0))
 
-                Return intX < intY
+                Return intX.CompareTo(intY)
             Catch ex As Exception
                 Return String.Compare(x.ToString, y.ToString())
             End Try

@@ -50,4 +50,14 @@ Partial Public Class frmProfileSettings
     Friend WithEvents lblProfileName As System.Windows.Forms.Label
     Friend WithEvents lblContainerValue As System.Windows.Forms.Label
     Friend WithEvents gbxTooSeparator As System.Windows.Forms.GroupBox
+    Private components As System.ComponentModel.IContainer
+    Private Const _customVideoDimensions As String = ResourceStrings.customDimensionsFF
+
+    Private Sub SetTooltipComponent(ByVal toolTip As System.Windows.Forms.ToolTip)
+        TooltipComponent = toolTip
+    End Sub
+
+    Private Function GetTooltipComponent() As System.Windows.Forms.ToolTip
+        Return TooltipComponent
+    End Function
 End Class

@@ -1,0 +1,43 @@
+Imports System.IO
+Imports System.Runtime.Serialization.Formatters.Binary
+Imports FFConversionSettings.ProfiledFormatType
+
+''' <summary>
+''' The start: opens the profile settings dialog for a profile file, the one named on the command
+''' line or else the sample profile beside the program.
+''' </summary>
+Friend Module Program
+    ''' <summary>The suffix of a custom profile file.</summary>
+    Friend Const New_x264Profile As String = ".xml"
+
+    ''' <summary>Holds the custom profiles, and the settings that OK recorded.</summary>
+    Friend CustomProfileFolder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "ProfileSettings")
+
+    <STAThread()>
+    Sub Main(ByVal args() As String)
+        Application.EnableVisualStyles()
+        Dim dialog As frmProfileSettings = CreateDialog(If(args.Length > 0, args(0), Path.Combine(Application.StartupPath, "SampleProfile.xml")), EnumProfileFormatType.Common, 1)
+        AddHandler dialog.EventShowHelp, Sub(topic) Console.WriteLine("Help topic: " & topic)
+        dialog.ShowDialog()
+    End Sub
+
+    ''' <summary>
+    ''' Builds the dialog for the profile in profileFile, loaded as the given type and ID. A file in
+    ''' the custom profile folder is a custom profile: it loads as My_Profile 1, as Save reloads it.
+    ''' </summary>
+    Friend Function CreateDialog(ByVal profileFile As String, ByVal profileType As EnumProfileFormatType, ByVal id As Integer) As frmProfileSettings
+        Dim conversion As New FFConversionSettings(FFConversionSettings.ConversionEngines.FFmpeg)
+        Dim profile As FFConversionSettings.ProfileFormatSettings = Nothing
+        Dim isCustom As Boolean = String.Equals(Path.GetDirectoryName(Path.GetFullPath(profileFile)), Path.GetFullPath(CustomProfileFolder))
+        If isCustom Then
+            profileType = EnumProfileFormatType.My_Profile
+            id = 1
+        End If
+        conversion.LoadSingleProfileSettings(profileType, id, profile, profileFile)
+        Dim customProfiles As New List(Of String)
+        If Directory.Exists(CustomProfileFolder) Then customProfiles.AddRange(Directory.GetFiles(CustomProfileFolder, "*" & New_x264Profile))
+        Dim dialog As New frmProfileSettings(CustomProfileFolder, profile, customProfiles, Nothing, Nothing)
+        If isCustom Then dialog.CustomProfileFullName = profileFile
+        Return dialog
+    End Function
+End Module

@@ -1,0 +1,190 @@
+Imports System.IO
+Imports System.Reflection
+Imports FFConversionSettings
+Imports FFConversionSettings.ProfiledFormatType
+Imports ProfileSettings
+
+''' <summary>
+''' The profile settings dialog, built and shown as the start builds it.
+''' </summary>
+Public Class ProfileDialogTests
+    Implements IDisposable
+
+    Private ReadOnly SampleFile As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SampleProfile.xml")
+    Private ReadOnly Conversion As New FFConversionSettings(ConversionEngines.FFmpeg)
+    Private ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+    Private Dialog As frmProfileSettings
+
+    Private Delegate Sub ProfileEdit(ByRef profile As ProfileFormatSettings)
+
+    Public Sub New()
+        Program.CustomProfileFolder = Folder
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If Dialog IsNot Nothing Then Dialog.Dispose()
+        If Directory.Exists(Folder) Then Directory.Delete(Folder, True)
+    End Sub
+
+    ''' <summary>Shows the dialog for the sample profile, changed by edit and written to a file first when given.</summary>
+    Private Function Open(Optional ByVal profileType As EnumProfileFormatType = EnumProfileFormatType.Common, Optional ByVal id As Integer = 1,
+                          Optional ByVal edit As ProfileEdit = Nothing, Optional ByVal profileFile As String = Nothing) As frmProfileSettings
+        If edit IsNot Nothing Then
+            Dim profile As ProfileFormatSettings
+            Conversion.LoadSingleProfileSettings(profileType, id, profile, SampleFile)
+            edit(profile)
+            If profileFile Is Nothing Then profileFile = Path.GetTempFileName()
+            Conversion.CreateCustomProfile(profileFile, profile)
+        End If
+        Dialog = Program.CreateDialog(If(profileFile, SampleFile), profileType, id)
+        Dialog.Show()
+        Return Dialog
+    End Function
+
+    Private Shared Function Items(ByVal combo As ComboBox) As String()
+        Return combo.Items.Cast(Of String)().ToArray()
+    End Function
+
+    Private Sub Invoke(ByVal name As String, ByVal ParamArray args() As Object)
+        GetType(frmProfileSettings).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Dialog, args)
+    End Sub
+
+    <Fact>
+    Public Sub OpensFilledFromTheProfile()
+        Dim d = Open()
+        Assert.Equal("Sample MP4 and MPEG-2", d.lblProfileName.Text)
+        Assert.Equal({"MP4", "MPEG-2 program stream"}, Items(d.cboContainer))
+        Assert.Equal({"H.264", "MPEG-4", "Copy video"}, Items(d.cboProfileVideoCompressors))
+        Assert.Equal({"23.976", "25", "29.97", "30"}, Items(d.cboProfileFrameRates))
+        Assert.Equal({"320 x 240", "640 x 480", "720 x 480", "1280 x 720", "1920 x 1080", "CUSTOM"}, Items(d.cboProfileVideoDimensions))
+        Assert.Equal({"AAC", "MP3"}, Items(d.cboProfileAudioCompressors))
+        Assert.Equal(New Object() {"MP4", "H.264", "25", "2000", "1280 x 720", "AAC", "44100", "128"},
+                     New Object() {d.cboContainer.Text, d.cboProfileVideoCompressors.Text, d.cboProfileFrameRates.Text, d.cboProfileBitRate.Text,
+                                   d.cboProfileVideoDimensions.Text, d.cboProfileAudioCompressors.Text, d.cboProfileAudioFrequency.Text, d.cboProfileAudioBitRate.Text})
+        Assert.True(d.rbtnStereoProfiles.Checked)
+        Assert.True(d.gbxAudioSettings.Visible)
+        Assert.Equal("Save As...", d.btnSaveProfile.Text)
+    End Sub
+
+    <Fact>
+    Public Sub SingleContainerShowsALabelAndAProfileWithoutAudioHidesItsSection()
+        Dim d = Open(edit:=Sub(ByRef p As ProfileFormatSettings)
+                               p.ContainerFormats = {p.ContainerFormats(1)}
+                               p.ContainerFormats(0).ID = 1
+                               p.ProfileInfo.HasAudio = False
+                           End Sub)
+        Assert.False(d.cboContainer.Visible)
+        Assert.Equal("MPEG-2 program stream", d.lblContainerValue.Text)
+        Assert.False(d.gbxAudioSettings.Visible)
+        Assert.True(d.gbxVideoSettings.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub ContainerChangeRefillsBothSections()
+        Dim d = Open()
+        d.cboContainer.SelectedIndex = 1
+        Assert.Equal("MPEG-2", d.lblProfileVideoCompressorsValue.Text)
+        Assert.Equal({"720 x 480", "720 x 576", "CUSTOM"}, Items(d.cboProfileVideoDimensions))
+        Assert.Equal("720 x 576", d.cboProfileVideoDimensions.Text)
+        Assert.Equal("MPEG-1 Layer II", d.lblProfileAudioCompressorsValue.Text)
+        Assert.Equal("48000 Hz", d.lblProfileFrequencyValue.Text)
+        Assert.Equal("224", d.cboProfileAudioBitRate.Text)
+    End Sub
+
+    <Fact>
+    Public Sub VideoCodecChangeRefillsItsListsAndCopyDisablesTheCustomSize()
+        Dim d = Open()
+        d.rbtnChangeDimensions.Checked = True
+        Assert.True(d.gbxCustomBox.Enabled)
+        d.cboProfileVideoCompressors.SelectedIndex = 1
+        Assert.Equal({"25", "30"}, Items(d.cboProfileFrameRates))
+        Assert.Equal("30", d.cboProfileFrameRates.Text)
+        Assert.Equal({"800", "1500"}, Items(d.cboProfileBitRate))
+        Assert.Equal("640 x 480", d.cboProfileVideoDimensions.Text)
+        d.cboProfileVideoCompressors.SelectedIndex = 2
+        Assert.Equal("25 fps", d.lblProfileFrameRateValue.Text)
+        Assert.False(d.gbxCustomBox.Enabled)
+        Assert.True(d.cboProfileVideoDimensions.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub AudioCodecChangeRefillsItsListsAndSurroundShowsTheNote()
+        Dim d = Open()
+        d.cboProfileAudioCompressors.SelectedIndex = 1
+        Assert.Equal({"44100", "48000"}, Items(d.cboProfileAudioFrequency))
+        Assert.Equal(New Object() {"48000", "192", True}, New Object() {d.cboProfileAudioFrequency.Text, d.cboProfileAudioBitRate.Text, d.rbtnMonoProfiles.Checked})
+
+        Dim dvd = Open(edit:=Sub(ByRef p As ProfileFormatSettings) p.CurrentSettings.audioCodec = "mpeg2audio")
+        Assert.True(dvd.cboProfileChannels.Visible)
+        Assert.False(dvd.rbtnMonoProfiles.Visible)
+        Assert.False(dvd.lblChannelWarningNote.Visible)
+        dvd.cboProfileChannels.SelectedIndex = 2
+        Assert.True(dvd.lblChannelWarningNote.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub DimensionsFollowPresetsTypingAndTheAspectLock()
+        Dim d = Open()
+        Assert.False(d.cboProfileVideoDimensions.Enabled)
+        d.rbtnChangeDimensions.Checked = True
+        Assert.True(d.cboProfileVideoDimensions.Enabled)
+        d.cboProfileVideoDimensions.SelectedItem = "640 x 480"
+        Assert.Equal({"640", "480"}, {d.tbxProfileWidth.Text, d.tbxProfileHeight.Text})
+
+        Dim letter As New KeyPressEventArgs("a"c)
+        Invoke("OnDimensionKeyPress", d.tbxProfileWidth, letter)
+        Assert.True(letter.Handled)
+        Assert.Equal("Numbers only", d.TooltipComponent.ToolTipTitle)
+        d.tbxProfileWidth.Text = "1920"
+        Dim fifthDigit As New KeyPressEventArgs("0"c)
+        Invoke("OnDimensionKeyPress", d.tbxProfileWidth, fifthDigit)
+        Assert.True(fifthDigit.Handled)
+
+        d.tbxProfileWidth.Text = "100"
+        d.tbxProfileHeight.Text = "50"
+        Invoke("ApplyDimensionFromBoxes", d.tbxProfileWidth, EventArgs.Empty)
+        Assert.Equal({"320", "240"}, {d.tbxProfileWidth.Text, d.tbxProfileHeight.Text})
+        Assert.Equal("320 x 240", d.cboProfileVideoDimensions.Text)
+
+        d.tbxProfileWidth.Text = "800"
+        Invoke("OnDimensionKeyUp", d.tbxProfileWidth, New KeyEventArgs(Keys.D0))
+        Assert.Equal("600", d.tbxProfileHeight.Text)
+        Invoke("ApplyDimensionFromBoxes", d.tbxProfileWidth, EventArgs.Empty)
+        Assert.Equal("CUSTOM", d.cboProfileVideoDimensions.Text)
+    End Sub
+
+    <Fact>
+    Public Sub TemplateProfilesReadTheAspectCombo()
+        Dim d = Open(EnumProfileFormatType.frmCustomProfileTEMPLATE, 1, Sub(ByRef p As ProfileFormatSettings) p.ProfileInfo.Name = "DVD template")
+        Dim ratios As New List(Of String)
+        For index As Integer = 0 To 2
+            d.cboProfileAspectRatio.SelectedIndex = index
+            ratios.Add(d.ReadAspectRatioFromSettingsDialog())
+        Next
+        Assert.Equal({"4:3", "2.35", "16:9"}, ratios)
+
+        Dim ipod = Open(EnumProfileFormatType.PF_APPLE_IPOD, 1, Sub(ByRef p As ProfileFormatSettings) p.ProfileInfo.Name = "Apple iPod Wide")
+        Assert.True(ipod.cboProfileAspectRatio.Visible)
+        Assert.False(ipod.cbxLockAspectRatio.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub RestoreDefaultsRefillsFromTheProfile()
+        Dim d = Open()
+        d.cboProfileVideoCompressors.SelectedIndex = 1
+        d.cboProfileAudioCompressors.SelectedIndex = 1
+        d.btnRestoreDefaults.PerformClick()
+        Assert.Equal(New Object() {"H.264", "25", "AAC", "44100", True},
+                     New Object() {d.cboProfileVideoCompressors.Text, d.cboProfileFrameRates.Text, d.cboProfileAudioCompressors.Text, d.cboProfileAudioFrequency.Text, d.rbtnKeepDimensions.Checked})
+    End Sub
+
+    <Fact>
+    Public Sub HelpButtonAndF1RaiseTheTopicOfTheProfile()
+        Dim topics As New List(Of String)
+        Dim d = Open(EnumProfileFormatType.DVD_Burning, 2, Sub(ByRef p As ProfileFormatSettings) Return)
+        AddHandler d.EventShowHelp, Sub(topic) topics.Add(topic)
+        d.btnHelp.PerformClick()
+        Invoke("ProcessDialogKey", Keys.F1)
+        Assert.Equal({"ProfileSettings.DS_SPF.htm", "ProfileSettings.DS_SPF.htm"}, topics)
+    End Sub
+End Class
