@@ -1,6 +1,7 @@
 Imports System.IO
 Imports System.Runtime.Serialization.Formatters.Binary
 Imports FFConversionSettings.ProfiledFormatType
+Imports LastProfile = PersistenceSettings.PersistenceSettings.ProfileSettings
 
 ''' <summary>
 ''' The start: opens the profile settings dialog for a profile file, the one named on the command
@@ -12,13 +13,14 @@ Friend Module Program
 
     ''' <summary>Holds the custom profiles, and the settings that OK recorded.</summary>
     Friend CustomProfileFolder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "ProfileSettings")
+    Private Const LastProfileFile As String = "LastProfile.bin"
 
     <STAThread()>
     Sub Main(ByVal args() As String)
         Application.EnableVisualStyles()
         Dim dialog As frmProfileSettings = CreateDialog(If(args.Length > 0, args(0), Path.Combine(Application.StartupPath, "SampleProfile.xml")), EnumProfileFormatType.Common, 1)
         AddHandler dialog.EventShowHelp, Sub(topic) Console.WriteLine("Help topic: " & topic)
-        dialog.ShowDialog()
+        If dialog.ShowDialog() = DialogResult.OK Then SaveLastProfile(dialog.profSettings)
     End Sub
 
     ''' <summary>
@@ -36,8 +38,27 @@ Friend Module Program
         conversion.LoadSingleProfileSettings(profileType, id, profile, profileFile)
         Dim customProfiles As New List(Of String)
         If Directory.Exists(CustomProfileFolder) Then customProfiles.AddRange(Directory.GetFiles(CustomProfileFolder, "*" & New_x264Profile))
-        Dim dialog As New frmProfileSettings(CustomProfileFolder, profile, customProfiles, Nothing, Nothing)
+        Dim dialog As New frmProfileSettings(CustomProfileFolder, profile, customProfiles, Nothing, LoadLastProfile())
         If isCustom Then dialog.CustomProfileFullName = profileFile
         Return dialog
+    End Function
+
+    ''' <summary>
+    ''' Keeps the settings that OK recorded, for the dialog of the next session.
+    ''' </summary>
+    Friend Sub SaveLastProfile(ByVal settings As LastProfile)
+        Directory.CreateDirectory(CustomProfileFolder)
+        Using stream As New FileStream(Path.Combine(CustomProfileFolder, LastProfileFile), FileMode.Create)
+            Dim formatter As New BinaryFormatter()
+            formatter.Serialize(stream, settings)
+        End Using
+    End Sub
+
+    Private Function LoadLastProfile() As LastProfile
+        Dim lastFile As String = Path.Combine(CustomProfileFolder, LastProfileFile)
+        If Not File.Exists(lastFile) Then Return Nothing
+        Using stream As New FileStream(lastFile, FileMode.Open, FileAccess.Read)
+            Return DirectCast(New BinaryFormatter().Deserialize(stream), LastProfile)
+        End Using
     End Function
 End Module

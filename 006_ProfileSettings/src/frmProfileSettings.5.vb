@@ -355,7 +355,7 @@ Partial Public Class frmProfileSettings
 
 #Region " - Other Controls - "
 
-    Private Sub rbtnLockAspectRatio_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub rbtnLockAspectRatio_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbxLockAspectRatio.CheckedChanged
         IsInitializing = True
     End Sub
 

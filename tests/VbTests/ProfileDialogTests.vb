@@ -187,4 +187,94 @@ Public Class ProfileDialogTests
         Invoke("ProcessDialogKey", Keys.F1)
         Assert.Equal({"ProfileSettings.DS_SPF.htm", "ProfileSettings.DS_SPF.htm"}, topics)
     End Sub
+
+    ''' <summary>Answers the save form, once it is open, with a profile name and OK.</summary>
+    Private Shared Sub AnswerSaveForm(ByVal name As String)
+        Dim timer As New Timer With {.Interval = 50}
+        AddHandler timer.Tick, Sub()
+                                   For Each form As frmSaveProfile In Application.OpenForms.OfType(Of frmSaveProfile)().ToArray()
+                                       timer.Stop()
+                                       form.tbxProfileName.Text = name
+                                       form.btnOk.PerformClick()
+                                   Next
+                               End Sub
+        timer.Start()
+    End Sub
+
+    <Fact>
+    Public Sub SaveAsWritesANewCustomProfileAndTheButtonBecomesSave()
+        Dim d = Open()
+        AnswerSaveForm("Holiday")
+        d.btnSaveProfile.PerformClick()
+        Dim saved As String = Path.Combine(Folder, "Holiday.xml")
+        Assert.Contains(saved, d.CustomProfileList)
+        Assert.Equal(New Object() {"Save", False, "Holiday"}, New Object() {d.btnSaveProfile.Text, d.btnSaveProfile.Enabled, d.lblProfileName.Text})
+        Dim profile As ProfileFormatSettings
+        Conversion.LoadSingleProfileSettings(EnumProfileFormatType.My_Profile, 1, profile, saved)
+        Assert.Equal("Holiday", profile.ProfileInfo.Name)
+        Assert.Equal("H.264", profile.DefaultContainer.DefaultVideoCodec.CodecFriendlyName)
+    End Sub
+
+    <Fact>
+    Public Sub SaveRewritesTheCustomProfileAndReloadsIt()
+        Directory.CreateDirectory(Folder)
+        Dim saved As String = Path.Combine(Folder, "Holiday.xml")
+        Dim d = Open(edit:=Sub(ByRef p As ProfileFormatSettings) p.ProfileInfo.Name = "Holiday", profileFile:=saved)
+        Assert.Equal(New Object() {"Save", False}, New Object() {d.btnSaveProfile.Text, d.btnSaveProfile.Enabled})
+        d.cbxLockAspectRatio.Checked = False
+        d.rbtnMonoProfiles.Checked = True
+        Assert.True(d.btnSaveProfile.Enabled)
+        d.btnSaveProfile.PerformClick()
+        Dim profile As ProfileFormatSettings
+        Conversion.LoadSingleProfileSettings(EnumProfileFormatType.My_Profile, 1, profile, saved)
+        Assert.Equal(1, profile.ContainerFormats(0).DefaultAudioCodec.Channels)
+        Assert.Equal(1, d.CurrentProfileSettings.ContainerFormats(0).DefaultAudioCodec.Channels)
+        Assert.Equal(New Object() {"Holiday", False}, New Object() {d.lblProfileName.Text, d.btnSaveProfile.Enabled})
+    End Sub
+
+    <Fact>
+    Public Sub OkRecordsTheChosenSettingsAndCancelRecordsNothing()
+        Dim d = Open()
+        d.cboProfileVideoCompressors.SelectedIndex = 1
+        d.btnOk.PerformClick()
+        Assert.Equal(New Object() {EnumProfileFormatType.Common, 1, 1, "MP4", "MPEG-4", "mpeg4", 30D, "640 x 480", "AAC", 2, True},
+                     New Object() {d.profSettings.SelectedDeviceType, d.profSettings.ProfileID, d.profSettings.ContainerID, d.profSettings.CurrentSettings.containerName,
+                                   d.profSettings.CurrentSettings.videoCodecName, d.profSettings.CurrentSettings.videoCodec, d.profSettings.CurrentSettings.frameRate,
+                                   d.profSettings.CurrentSettings.videoSize, d.profSettings.CurrentSettings.audioCodecName, d.profSettings.CurrentSettings.channels,
+                                   d.profSettings.Dimensions.isKeepSource})
+        d.Dispose()
+
+        Dim cancelled = Open()
+        cancelled.btnCancel.PerformClick()
+        Assert.False(cancelled.Visible)
+        Assert.Null(cancelled.profSettings.CurrentSettings)
+    End Sub
+
+    <Fact>
+    Public Sub SettingsRecordedAtOkComeBackWhenTheProfileOpensAgain()
+        Dim d = Open()
+        d.cboProfileVideoCompressors.SelectedIndex = 1
+        d.rbtnMonoProfiles.Checked = True
+        d.rbtnChangeDimensions.Checked = True
+        d.cboProfileVideoDimensions.SelectedItem = "320 x 240"
+        d.btnOk.PerformClick()
+        Program.SaveLastProfile(d.profSettings)
+        d.Dispose()
+
+        Dim again = Open()
+        Assert.Equal(New Object() {"MPEG-4", "30", True, True, "320 x 240"},
+                     New Object() {again.cboProfileVideoCompressors.Text, again.cboProfileFrameRates.Text, again.rbtnMonoProfiles.Checked,
+                                   again.rbtnChangeDimensions.Checked, again.cboProfileVideoDimensions.Text})
+    End Sub
+
+    <Fact>
+    Public Sub AnEditMarksTheProfileNameAsModified()
+        Dim d = Open()
+        d.rbtnMonoProfiles.Checked = True
+        Assert.Equal("Sample MP4 and MPEG-2", d.lblProfileName.Text)
+        d.cbxLockAspectRatio.Checked = False
+        d.rbtnStereoProfiles.Checked = True
+        Assert.Equal("Sample MP4 and MPEG-2 (modified)", d.lblProfileName.Text)
+        Assert.True(d.btnSaveProfile.Enabled)
+    End Sub
 End Class
