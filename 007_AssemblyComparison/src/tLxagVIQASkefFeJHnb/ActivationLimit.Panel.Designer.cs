@@ -54,6 +54,9 @@ namespace tLxagVIQASkefFeJHnb
             // 
             this.pnlContent.Controls.Add(this.lblTitle2);
             this.pnlContent.Controls.Add(this.lblTitle);
+            this.pnlContent.Controls.Add(this.pbxRequired);
+            this.pnlContent.Controls.Add(this.lblRequired);
+            this.pnlContent.Controls.Add(this.lblDetail);
             this.pnlContent.Location = new System.Drawing.Point(170, 0);
             this.pnlContent.Size = new System.Drawing.Size(514, 421);
             // 
