@@ -8,4 +8,6 @@ if ! dpkg -s $packages >/dev/null 2>&1; then
   DEBIAN_FRONTEND=noninteractive apt-get install -y -qq --no-install-recommends $packages >/dev/null
 fi
 dotnet build All.slnx
-xvfb-run -a dotnet test All.slnx --no-build
+for tests in tests/VbTests/VbTests.vbproj tests/CsTests/CsTests.csproj; do
+  xvfb-run -a dotnet test "$tests" --no-build
+done
