@@ -135,23 +135,17 @@ namespace DeployLX.Licensing.v3
         }
     }
 
-    /// <summary>A message a panel hands to the host: an address to open, with what it is about.</summary>
+    /// <summary>A message a panel hands to the host: an address to open, with the records it concerns.</summary>
     class ActivationMessage
     {
         public ActivationMessage(string caption, string text, string address, ValidationRecordCollection records, bool openAddress)
         {
-            Caption = caption;
-            Text = text;
             Address = address;
             Records = records;
-            OpenAddress = openAddress;
         }
 
-        public string Caption { get; }
-        public string Text { get; }
         public string Address { get; }
         public ValidationRecordCollection Records { get; }
-        public bool OpenAddress { get; }
     }
 
     /// <summary>The licence being activated. The newest context is the current one.</summary>
