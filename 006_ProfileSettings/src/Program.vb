@@ -18,19 +18,23 @@ Friend Module Program
     <STAThread()>
     Sub Main(ByVal args() As String)
         Application.EnableVisualStyles()
-        Dim dialog As frmProfileSettings = CreateDialog(If(args.Length > 0, args(0), Path.Combine(Application.StartupPath, "SampleProfile.xml")), EnumProfileFormatType.Common, 1)
+        Dim dialog As frmProfileSettings = CreateDialog(If(args.Length > 0, args(0), Path.Combine(Application.StartupPath, "SampleProfile.xml")))
         AddHandler dialog.EventShowHelp, Sub(topic) Console.WriteLine("Help topic: " & topic)
         If dialog.ShowDialog() = DialogResult.OK Then SaveLastProfile(dialog.profSettings)
     End Sub
 
     ''' <summary>
-    ''' Builds the dialog for the profile in profileFile, loaded as the given type and ID. A file in
-    ''' the custom profile folder is a custom profile: it loads as My_Profile 1, as Save reloads it.
+    ''' Builds the dialog for the profile in profileFile, loaded as the type and ID that its ProfileInfo
+    ''' holds. A file in the custom profile folder is a custom profile: it loads as My_Profile 1, as
+    ''' Save reloads it.
     ''' </summary>
-    Friend Function CreateDialog(ByVal profileFile As String, ByVal profileType As EnumProfileFormatType, ByVal id As Integer) As frmProfileSettings
+    Friend Function CreateDialog(ByVal profileFile As String) As frmProfileSettings
         Dim conversion As New FFConversionSettings(FFConversionSettings.ConversionEngines.FFmpeg)
         Dim profile As FFConversionSettings.ProfileFormatSettings = Nothing
         Dim isCustom As Boolean = String.Equals(Path.GetDirectoryName(Path.GetFullPath(profileFile)), Path.GetFullPath(CustomProfileFolder))
+        Dim info = XElement.Load(profileFile).<ProfileInfo>
+        Dim profileType As EnumProfileFormatType = [Enum].Parse(GetType(EnumProfileFormatType), info.<ProfileType>.Value)
+        Dim id As Integer = info.<ID>.Value
         If isCustom Then
             profileType = EnumProfileFormatType.My_Profile
             id = 1

@@ -188,14 +188,15 @@ Partial Public Class frmProfileSettings
     Private Sub OnSaveProfileClick(ByVal sender As Object, ByVal e As EventArgs) Handles btnSaveProfile.Click
 
         If btnSaveProfile.Text.Equals(ButtonCaptions.CaptionTexts.CustomProfileSave()) Then
+            Dim editedInfo As ProfileInformation = EditedFormatSettings.ProfileInfo
+            ReadSettingsFromUI()
             If atleastOneProfileCreated Then
                 ' After a profile has been created in this session, the edited name and
                 ' description are kept. Otherwise those of the loaded profile are used.
-                Me.EditedFormatSettings.ProfileInfo = BuildProfileInfo(EditedFormatSettings.ProfileInfo.Name, EditedFormatSettings.ProfileInfo.FormatDesc)
+                Me.EditedFormatSettings.ProfileInfo = BuildProfileInfo(editedInfo.Name, editedInfo.FormatDesc)
             Else
                 Me.EditedFormatSettings.ProfileInfo = BuildProfileInfo(Me.CurrentFormatSettings.ProfileInfo.Name, Me.CurrentFormatSettings.ProfileInfo.FormatDesc)
             End If
-            ReadSettingsFromUI()
             If IsNothing(ConversionSettings) Then
                 ConversionSettings = New FFConversionSettings(FFConversionSettings.ConversionEngines.FFmpeg)
             End If

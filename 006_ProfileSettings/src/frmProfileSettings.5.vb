@@ -513,10 +513,10 @@ Partial Public Class frmProfileSettings
         Dim c As Char = e.KeyChar
 
         ' Remember the last entered width and height
-        If txtBox.Tag = "_currentMinWidth" And txtBox.Text.Length > 1 Then
+        If txtBox.Tag = "Width" And txtBox.Text.Length > 1 Then
             _lastWidth = Integer.Parse(txtBox.Text, System.Globalization.CultureInfo.InvariantCulture)
 
-        ElseIf txtBox.Tag = "_currentMinHeight" And txtBox.Text.Length > 1 Then
+        ElseIf txtBox.Tag = "Height" And txtBox.Text.Length > 1 Then
             _lastHeight = Integer.Parse(txtBox.Text, System.Globalization.CultureInfo.InvariantCulture)
 
         Else

@@ -26,7 +26,7 @@ Public Class ProfileDialogTests
         If Directory.Exists(Folder) Then Directory.Delete(Folder, True)
     End Sub
 
-    ''' <summary>Shows the dialog for the sample profile, changed by edit and written to a file first when given.</summary>
+    ''' <summary>Shows the dialog for the sample profile, loaded as the given type and ID, changed by edit and written to a file first when given.</summary>
     Private Function Open(Optional ByVal profileType As EnumProfileFormatType = EnumProfileFormatType.Common, Optional ByVal id As Integer = 1,
                           Optional ByVal edit As ProfileEdit = Nothing, Optional ByVal profileFile As String = Nothing) As frmProfileSettings
         If edit IsNot Nothing Then
@@ -36,7 +36,7 @@ Public Class ProfileDialogTests
             If profileFile Is Nothing Then profileFile = Path.GetTempFileName()
             Conversion.CreateCustomProfile(profileFile, profile)
         End If
-        Dialog = Program.CreateDialog(If(profileFile, SampleFile), profileType, id)
+        Dialog = Program.CreateDialog(If(profileFile, SampleFile))
         Dialog.Show()
         Return Dialog
     End Function
@@ -135,10 +135,16 @@ Public Class ProfileDialogTests
         Invoke("OnDimensionKeyPress", d.tbxProfileWidth, letter)
         Assert.True(letter.Handled)
         Assert.Equal("Numbers only", d.TooltipComponent.ToolTipTitle)
+        Dim backspace As New KeyPressEventArgs(ChrW(8))
+        Invoke("OnDimensionKeyPress", d.tbxProfileWidth, backspace)
+        Assert.False(backspace.Handled)
         d.tbxProfileWidth.Text = "1920"
         Dim fifthDigit As New KeyPressEventArgs("0"c)
         Invoke("OnDimensionKeyPress", d.tbxProfileWidth, fifthDigit)
         Assert.True(fifthDigit.Handled)
+        d.tbxProfileWidth.Text = "19200"
+        Invoke("OnDimensionKeyUp", d.tbxProfileWidth, New KeyEventArgs(Keys.D0))
+        Assert.Equal("1920", d.tbxProfileWidth.Text)
 
         d.tbxProfileWidth.Text = "100"
         d.tbxProfileHeight.Text = "50"
@@ -230,6 +236,17 @@ Public Class ProfileDialogTests
         Assert.Equal(1, profile.ContainerFormats(0).DefaultAudioCodec.Channels)
         Assert.Equal(1, d.CurrentProfileSettings.ContainerFormats(0).DefaultAudioCodec.Channels)
         Assert.Equal(New Object() {"Holiday", False}, New Object() {d.lblProfileName.Text, d.btnSaveProfile.Enabled})
+
+        d.Dispose()
+
+        Dim trip = Open()
+        AnswerSaveForm("Trip")
+        trip.btnSaveProfile.PerformClick()
+        trip.cbxLockAspectRatio.Checked = False
+        trip.cbxLockAspectRatio.Checked = True
+        trip.btnSaveProfile.PerformClick()
+        Conversion.LoadSingleProfileSettings(EnumProfileFormatType.My_Profile, 1, profile, Path.Combine(Folder, "Trip.xml"))
+        Assert.Equal({"Trip", "Trip"}, {profile.ProfileInfo.Name, trip.lblProfileName.Text})
     End Sub
 
     <Fact>
@@ -265,6 +282,10 @@ Public Class ProfileDialogTests
         Assert.Equal(New Object() {"MPEG-4", "30", True, True, "320 x 240"},
                      New Object() {again.cboProfileVideoCompressors.Text, again.cboProfileFrameRates.Text, again.rbtnMonoProfiles.Checked,
                                    again.rbtnChangeDimensions.Checked, again.cboProfileVideoDimensions.Text})
+        again.Dispose()
+
+        Dim other = Open(EnumProfileFormatType.Common, 5, Sub(ByRef p As ProfileFormatSettings) Return)
+        Assert.Equal("H.264", other.cboProfileVideoCompressors.Text)
     End Sub
 
     <Fact>
