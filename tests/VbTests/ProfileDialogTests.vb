@@ -26,7 +26,7 @@ Public Class ProfileDialogTests
         If Directory.Exists(Folder) Then Directory.Delete(Folder, True)
     End Sub
 
-    ''' <summary>Shows the dialog for the sample profile, loaded as the given type and ID, changed by edit and written to a file first when given.</summary>
+    ''' <summary>Shows the dialog for the sample profile; when edit is given, it is first loaded as the given type and ID, changed by edit and written to a file.</summary>
     Private Function Open(Optional ByVal profileType As EnumProfileFormatType = EnumProfileFormatType.Common, Optional ByVal id As Integer = 1,
                           Optional ByVal edit As ProfileEdit = Nothing, Optional ByVal profileFile As String = Nothing) As frmProfileSettings
         If edit IsNot Nothing Then
