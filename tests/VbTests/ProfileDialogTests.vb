@@ -210,6 +210,7 @@ Public Class ProfileDialogTests
     <Fact>
     Public Sub SaveAsWritesANewCustomProfileAndTheButtonBecomesSave()
         Dim d = Open()
+        d.rbtnMonoProfiles.Checked = True
         AnswerSaveForm("Holiday")
         d.btnSaveProfile.PerformClick()
         Dim saved As String = Path.Combine(Folder, "Holiday.xml")
@@ -219,6 +220,13 @@ Public Class ProfileDialogTests
         Conversion.LoadSingleProfileSettings(EnumProfileFormatType.My_Profile, 1, profile, saved)
         Assert.Equal("Holiday", profile.ProfileInfo.Name)
         Assert.Equal("H.264", profile.DefaultContainer.DefaultVideoCodec.CodecFriendlyName)
+
+        d.Dispose()
+        Dim reopened = Open(profileFile:=saved)
+        Assert.True(reopened.rbtnMonoProfiles.Checked)
+        reopened.cboProfileAudioCompressors.SelectedIndex = 1
+        Assert.Equal("MP3", reopened.cboProfileAudioCompressors.Text)
+        Assert.True(reopened.rbtnMonoProfiles.Checked)
     End Sub
 
     <Fact>

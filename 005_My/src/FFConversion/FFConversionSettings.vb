@@ -107,7 +107,7 @@ Public Class FFConversionSettings
         Public extension As String
         Public videoCodec As String
         Public videoCodecName As String
-        Public audioCodec As String
+        Public audioCodec As String = ""
         Public audioCodecName As String
         Public videoSize As String
         Public aspectRatio As String
