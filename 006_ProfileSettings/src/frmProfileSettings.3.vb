@@ -348,13 +348,13 @@ Partial Public Class frmProfileSettings
                         cboProfileVideoCompressors.SelectedItem = lastSelectedProfile.CurrentSettings.videoCodecName
                         lblProfileVideoCompressorsValue.Text = lastSelectedProfile.CurrentSettings.videoCodecName
 
-                        ' Decimal.ToString follows the current culture, and the item must equal
-                        ' that text exactly. When no item is selected, the checks after the
+                        ' The items are written with a dot, so the values are matched in the
+                        ' invariant culture. When no item is selected, the checks after the
                         ' dimensions fall back to index 0.
-                        cboProfileFrameRates.SelectedItem = lastSelectedProfile.CurrentSettings.frameRate.ToString
+                        cboProfileFrameRates.SelectedItem = lastSelectedProfile.CurrentSettings.frameRate.ToString(CultureInfo.InvariantCulture)
                         lblProfileFrameRateValue.Text = lastSelectedProfile.CurrentSettings.frameRate.ToString & " fps"
 
-                        cboProfileBitRate.SelectedItem = lastSelectedProfile.CurrentSettings.videoBitrate.ToString
+                        cboProfileBitRate.SelectedItem = lastSelectedProfile.CurrentSettings.videoBitrate.ToString(CultureInfo.InvariantCulture)
                         lblProfileBitrateValue.Text = lastSelectedProfile.CurrentSettings.videoBitrate.ToString
                         If cboProfileAspectRatio.Visible = True Then
 
@@ -433,10 +433,10 @@ Partial Public Class frmProfileSettings
                         cboProfileAudioCompressors.SelectedItem = lastSelectedProfile.CurrentSettings.audioCodecName
                         lblProfileAudioCompressorsValue.Text = lastSelectedProfile.CurrentSettings.audioCodecName
 
-                        cboProfileAudioFrequency.SelectedItem = lastSelectedProfile.CurrentSettings.frequencyRate.ToString
+                        cboProfileAudioFrequency.SelectedItem = lastSelectedProfile.CurrentSettings.frequencyRate.ToString(CultureInfo.InvariantCulture)
                         lblProfileFrequencyValue.Text = lastSelectedProfile.CurrentSettings.frequencyRate.ToString & " kHz"
 
-                        cboProfileAudioBitRate.SelectedItem = lastSelectedProfile.CurrentSettings.audioBitrate.ToString
+                        cboProfileAudioBitRate.SelectedItem = lastSelectedProfile.CurrentSettings.audioBitrate.ToString(CultureInfo.InvariantCulture)
                         lblProfileAudioBitrateValue.Text = lastSelectedProfile.CurrentSettings.audioBitrate.ToString & " kb/s"
 
                         If cboProfileChannels.Visible Then
@@ -504,9 +504,8 @@ Partial Public Class frmProfileSettings
     End Sub
 
     ''' <summary>
-    ''' The default string sort compares text, not dimensions: "1280x720" comes before "320x240",
-    ''' which comes before "640x480". Use DimensionComparer, as elsewhere in this class, when
-    ''' numeric order is needed.
+    ''' Sorts the listed sizes by width with DimensionComparer, as elsewhere in this class, so
+    ''' "320x240" comes before "640x480" and "1280x720", and "CUSTOM" stays last.
     ''' </summary>
     Public Sub SortDimensionsCombobox()
         Try
@@ -517,7 +516,7 @@ Partial Public Class frmProfileSettings
                 SizesArray(j) = CStr(cboProfileVideoDimensions.Items.Item(j))
 
             Next
-            Array.Sort(SizesArray)
+            Array.Sort(SizesArray, New DimensionComparer)
             cboProfileVideoDimensions.Items.Clear()
             For j = 0 To SizesArray.Length - 1
                 cboProfileVideoDimensions.Items.Add(SizesArray(j))

@@ -221,11 +221,7 @@ Partial Public Class frmProfileSettings
             objFrmSaveProfile.ShowDialog()
 
             If isNewProfileCreated Then
-                btnSaveProfile.Text = ButtonCaptions.CaptionTexts.CustomProfileSave()
-                btnSaveProfile.Enabled = False
                 ReadSettingsFromUI()
-                Me.lblProfileName.Text = Me.NewProfileName
-                Me.GetTooltipComponent().SetToolTip(Me.lblProfileName, Me.NewProfileName)
 
                 If Not Directory.Exists(CustomProfileDirectory) Then
                     Directory.CreateDirectory(CustomProfileDirectory)
@@ -233,21 +229,28 @@ Partial Public Class frmProfileSettings
                 'Now save the Information
                 Me.EditedFormatSettings.ProfileInfo = BuildProfileInfo(objFrmSaveProfile.tbxProfileName.Text, objFrmSaveProfile.tbxProfileDescription.Text)
                 Dim customProfileFile As String = CustomProfilePath
-                ' If creating the profile throws, the exception is dropped and the flags below
-                ' keep their earlier values.
+                ' If creating the profile throws, the error is shown, the button stays in Save As
+                ' mode and the profile does not count as created.
                 Try
                     If IsNothing(ConversionSettings) Then
                         ConversionSettings = New FFConversionSettings(FFConversionSettings.ConversionEngines.FFmpeg)
                     End If
                     ConversionSettings.CreateCustomProfile(customProfileFile, Me.EditedFormatSettings)
                     AddCustomProfile(customProfileFile)
+                    btnSaveProfile.Text = ButtonCaptions.CaptionTexts.CustomProfileSave()
+                    btnSaveProfile.Enabled = False
+                    Me.lblProfileName.Text = Me.NewProfileName
+                    Me.GetTooltipComponent().SetToolTip(Me.lblProfileName, Me.NewProfileName)
                     isNewProfileCreated = True
                     atleastOneProfileCreated = True
                 Catch ex As Exception
+                    isNewProfileCreated = False
+                    MessageBoxDialog.ShowDialog(ex.Message, Me.Text, Me, MessageBoxIcon.Error, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
                 End Try
             Else
                 objFrmSaveProfile.tbxProfileName.Focus()
             End If
+            objFrmSaveProfile.Dispose()
         End If
 
     End Sub

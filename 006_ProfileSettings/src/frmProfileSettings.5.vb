@@ -101,16 +101,15 @@ Partial Public Class frmProfileSettings
         Else
             cboProfileChannels.Visible = False
 
-            ' Mono is decided by the selected codec's defaults, but stereo by
-            ' DefaultContainer.DefaultAudioCodec; when neither test matches, no radio button is
-            ' changed.
+            ' Mono and stereo are decided by the selected codec's defaults; when neither matches,
+            ' no radio button is changed.
             If CurrentFormatSettings.ContainerFormats(iContainerSelectedIndex).AudioCodecs(cboProfileAudioCompressors.SelectedIndex).Channels.Length > 1 Then
                 lblProfileAudioChannelValue.Visible = False
                 rbtnStereoProfiles.Visible = True
                 rbtnMonoProfiles.Visible = True
                 If CurrentFormatSettings.ContainerFormats(iContainerSelectedIndex).AudioCodecs(cboProfileAudioCompressors.SelectedIndex).DefaultAudioCodecSettings.Channels = 1 Then
                     rbtnMonoProfiles.Checked = True
-                ElseIf CurrentFormatSettings.DefaultContainer.DefaultAudioCodec.Channels = 2 Then
+                ElseIf CurrentFormatSettings.ContainerFormats(iContainerSelectedIndex).AudioCodecs(cboProfileAudioCompressors.SelectedIndex).DefaultAudioCodecSettings.Channels = 2 Then
                     rbtnStereoProfiles.Checked = True
                 End If
             ElseIf CurrentFormatSettings.ContainerFormats(iContainerSelectedIndex).AudioCodecs(cboProfileAudioCompressors.SelectedIndex).DefaultAudioCodecSettings.Channels = 1 Then
@@ -119,7 +118,7 @@ Partial Public Class frmProfileSettings
                 lblProfileAudioChannelValue.Visible = True
                 lblProfileAudioChannelValue.Text = frmMainWindow.SC_Audio_Mono
                 rbtnMonoProfiles.Checked = True
-            ElseIf CurrentFormatSettings.DefaultContainer.DefaultAudioCodec.Channels = 2 Then
+            ElseIf CurrentFormatSettings.ContainerFormats(iContainerSelectedIndex).AudioCodecs(cboProfileAudioCompressors.SelectedIndex).DefaultAudioCodecSettings.Channels = 2 Then
                 rbtnStereoProfiles.Visible = False
                 rbtnMonoProfiles.Visible = False
                 lblProfileAudioChannelValue.Visible = True
@@ -449,9 +448,9 @@ Partial Public Class frmProfileSettings
         Dim maxWidth As Integer = CInt(maxDimension.Substring(0, maxDimension.IndexOf("x") - 1).Trim(Chr(0)))
         Dim maxHeight As Integer = CInt(maxDimension.Substring(maxDimension.IndexOf("x") + 1).Trim(Chr(0)))
 
-        'seperate the height and width text values
-        Dim currWidth As Integer = CInt(Me.tbxProfileWidth.Text.Trim(Chr(0)))
-        Dim currHeight As Integer = CInt(Me.tbxProfileHeight.Text.Trim(Chr(0)))
+        'seperate the height and width text values; an empty box counts as 0
+        Dim currWidth As Integer = CInt(Val(Me.tbxProfileWidth.Text.Trim(Chr(0))))
+        Dim currHeight As Integer = CInt(Val(Me.tbxProfileHeight.Text.Trim(Chr(0))))
 
         'If the custom dimension is smaller than the first listed dimension then reset the text.
         If maxWidth > currWidth Or maxHeight > currHeight Then
@@ -585,8 +584,8 @@ Partial Public Class frmProfileSettings
 
         'determine the other dimension to calculate the effective AspectRatio
         If txtBox.Name = tbxProfileWidth.Name And cbxLockAspectRatio.Checked Then
-            ' An empty height box makes Integer.Parse throw here.
-            oppositeDimensionValue = Integer.Parse(Me.tbxProfileHeight.Text, System.Globalization.CultureInfo.InvariantCulture)
+            ' An empty height box counts as 0, so the height is computed from the width.
+            oppositeDimensionValue = If(Me.tbxProfileHeight.Text = "", 0, Integer.Parse(Me.tbxProfileHeight.Text, System.Globalization.CultureInfo.InvariantCulture))
             ' Category 0 recomputes the height from the width; category 2 reverts the width to its
             ' last value.
             If GetAspectRatioCategory(currDimensionValue, oppositeDimensionValue) = 0 Then

@@ -12,9 +12,9 @@ Partial Public Class frmProfileSettings
         Public Function Compare(ByVal x As Object, ByVal y As Object) _
             As Integer Implements System.Collections.IComparer.Compare
 
-            ' An item without "x" compares equal to anything.
+            ' An item without "x" sorts after a size and equal to another such item.
             If Not x.ToString.Contains("x") Then
-                Return 0
+                Return If(y.ToString.Contains("x"), 1, 0)
             End If
 
             ' A size sorts before an item without "x", so "CUSTOM" stays last.
@@ -44,7 +44,7 @@ Partial Public Class frmProfileSettings
 
 #Region "Aspect Ratio Functions"
     Private Sub OnDimensionsInputChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbxLockAspectRatio.CheckedChanged
-        If Not String.IsNullOrEmpty(tbxProfileHeight.Text) AndAlso cbxLockAspectRatio.Checked Then
+        If Not String.IsNullOrEmpty(tbxProfileHeight.Text) AndAlso Not String.IsNullOrEmpty(tbxProfileWidth.Text) AndAlso cbxLockAspectRatio.Checked Then
 
             Dim width As Integer = Integer.Parse(tbxProfileWidth.Text, CultureInfo.InvariantCulture)
             Dim height As Integer = Integer.Parse(tbxProfileHeight.Text, CultureInfo.InvariantCulture)
@@ -84,9 +84,9 @@ Partial Public Class frmProfileSettings
             ' and the catch yields category 0.
             Dim division As Decimal = Convert.ToDecimal(Convert.ToDouble(width) / Convert.ToDouble(height))
 
-            ' The quotient is formatted with the aspectRatio resource pattern and parsed back with
-            ' the invariant culture, so its precision follows that pattern.
-            Dim divisionNumber As String = [String].Format(ResourceStrings.aspectRatio, division)
+            ' The quotient is formatted with the aspectRatio resource pattern and parsed back, both
+            ' in the invariant culture, so its precision follows that pattern.
+            Dim divisionNumber As String = [String].Format(CultureInfo.InvariantCulture, ResourceStrings.aspectRatio, division)
             division = Decimal.Parse(divisionNumber, CultureInfo.InvariantCulture)
 
             ' Category 1 covers ratios strictly between 1.3 and 1.39 (4:3 is 1.333), 2 covers
@@ -118,6 +118,7 @@ Partial Public Class frmProfileSettings
         Dim adaptedheightInteger As Integer = Convert.ToInt32(Decimal.Truncate(adaptedheight))
         If adaptedheightInteger < 1 Then
             adaptedheightInteger = 1
+            tbNewHeight.Text = adaptedheightInteger.ToString
         Else
             ' Heights over 2000 leave the textbox unchanged.
             If adaptedheightInteger > 2000 Then
@@ -172,8 +173,8 @@ Partial Public Class frmProfileSettings
     Private Sub SetWidthFromHeight(ByVal width As Integer, ByVal height As Integer, ByVal tb As TextBox)
         Dim tbNewWidth As TextBox = tb
 
-        Dim adaptedwidth As Decimal = height * 1.3
-        ' Convert.ToInt32 rounds rather than truncates, so 721 gives 937.
+        Dim adaptedwidth As Decimal = height / 0.75
+        ' Convert.ToInt32 rounds rather than truncates, so 722 gives 963.
         Dim adaptedwidthInteger As Integer = Convert.ToInt32(adaptedwidth)
         If adaptedwidthInteger < 1 Then
             adaptedwidthInteger = 1

@@ -1,3 +1,4 @@
+Imports System.Globalization
 Imports System.IO
 Imports System.Reflection
 Imports FFConversionSettings
@@ -47,6 +48,17 @@ Public Class ProfileDialogTests
 
     Private Sub Invoke(ByVal name As String, ByVal ParamArray args() As Object)
         GetType(frmProfileSettings).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Dialog, args)
+    End Sub
+
+    ''' <summary>Runs action with a comma as the decimal separator, as a German locale has it.</summary>
+    Private Shared Sub WithCommaDecimals(ByVal action As Action)
+        Dim culture As CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("de-DE")
+        Try
+            action()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
     End Sub
 
     <Fact>
@@ -150,11 +162,25 @@ Public Class ProfileDialogTests
         d.tbxProfileHeight.Text = "50"
         Invoke("ApplyDimensionFromBoxes", d.tbxProfileWidth, EventArgs.Empty)
         Assert.Equal({"320", "240"}, {d.tbxProfileWidth.Text, d.tbxProfileHeight.Text})
+        d.tbxProfileWidth.Text = ""
+        Invoke("ApplyDimensionFromBoxes", d.tbxProfileWidth, EventArgs.Empty)
+        Assert.Equal("320", d.tbxProfileWidth.Text)
         Assert.Equal("320 x 240", d.cboProfileVideoDimensions.Text)
 
         d.tbxProfileWidth.Text = "800"
         Invoke("OnDimensionKeyUp", d.tbxProfileWidth, New KeyEventArgs(Keys.D0))
         Assert.Equal("600", d.tbxProfileHeight.Text)
+        d.tbxProfileHeight.Text = ""
+        Invoke("OnDimensionKeyUp", d.tbxProfileWidth, New KeyEventArgs(Keys.D0))
+        Assert.Equal("600", d.tbxProfileHeight.Text)
+        d.tbxProfileWidth.Text = ""
+        d.cbxLockAspectRatio.Checked = False
+        d.cbxLockAspectRatio.Checked = True
+        Assert.Equal("600", d.tbxProfileHeight.Text)
+        d.tbxProfileHeight.Text = "520"
+        d.tbxProfileWidth.Text = "700"
+        WithCommaDecimals(Sub() Invoke("OnDimensionKeyUp", d.tbxProfileWidth, New KeyEventArgs(Keys.D0)))
+        Assert.Equal("520", d.tbxProfileHeight.Text)
         Invoke("ApplyDimensionFromBoxes", d.tbxProfileWidth, EventArgs.Empty)
         Assert.Equal("CUSTOM", d.cboProfileVideoDimensions.Text)
     End Sub
@@ -194,6 +220,21 @@ Public Class ProfileDialogTests
         Assert.Equal({"ProfileSettings.DS_SPF.htm", "ProfileSettings.DS_SPF.htm"}, topics)
     End Sub
 
+    ''' <summary>Closes the next message box that opens over the dialog, and gives back its caption.</summary>
+    Private Shared Function CloseMessageBox() As List(Of String)
+        Dim captions As New List(Of String)
+        Dim timer As New Timer With {.Interval = 50}
+        AddHandler timer.Tick, Sub()
+                                   For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal AndAlso TypeOf f IsNot frmSaveProfile).ToArray()
+                                       timer.Stop()
+                                       captions.Add(box.Text)
+                                       box.Close()
+                                   Next
+                               End Sub
+        timer.Start()
+        Return captions
+    End Function
+
     ''' <summary>Answers the save form, once it is open, with a profile name and OK.</summary>
     Private Shared Sub AnswerSaveForm(ByVal name As String)
         Dim timer As New Timer With {.Interval = 50}
@@ -211,6 +252,12 @@ Public Class ProfileDialogTests
     Public Sub SaveAsWritesANewCustomProfileAndTheButtonBecomesSave()
         Dim d = Open()
         d.rbtnMonoProfiles.Checked = True
+        Directory.CreateDirectory(Path.Combine(Folder, "Blocked.xml"))
+        Dim errors As List(Of String) = CloseMessageBox()
+        AnswerSaveForm("Blocked")
+        d.btnSaveProfile.PerformClick()
+        Assert.Equal(New Object() {d.Text, "Save As...", True, "Sample MP4 and MPEG-2", False},
+                     New Object() {errors.SingleOrDefault(), d.btnSaveProfile.Text, d.btnSaveProfile.Enabled, d.lblProfileName.Text, d.isNewProfileCreated})
         AnswerSaveForm("Holiday")
         d.btnSaveProfile.PerformClick()
         Dim saved As String = Path.Combine(Folder, "Holiday.xml")
@@ -294,6 +341,17 @@ Public Class ProfileDialogTests
 
         Dim other = Open(EnumProfileFormatType.Common, 5, Sub(ByRef p As ProfileFormatSettings) Return)
         Assert.Equal("H.264", other.cboProfileVideoCompressors.Text)
+        other.Dispose()
+
+        WithCommaDecimals(Sub()
+                              Dim rate = Open()
+                              rate.cboProfileVideoCompressors.SelectedIndex = 0
+                              rate.cboProfileFrameRates.SelectedItem = "29.97"
+                              rate.btnOk.PerformClick()
+                              Program.SaveLastProfile(rate.profSettings)
+                              rate.Dispose()
+                              Assert.Equal("29.97", Open().cboProfileFrameRates.Text)
+                          End Sub)
     End Sub
 
     <Fact>
