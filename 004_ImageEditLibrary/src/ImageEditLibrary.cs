@@ -1,17 +1,13 @@
 using System;
 using System.Drawing;
-using System.Drawing.Imaging;  
-using System.Drawing;
-using System.Drawing.Imaging; 
-using System.Runtime.CompilerServices;
-using System.Runtime.CompilerServices;
+using System.Drawing.Imaging;
 
 namespace ImageEditLibrary
 {
 	public class ImageEditLibrary
 	{
 		/// <summary>
-		/// These statics carry state from SetParamer into the pixel pass, so each call must set
+		/// These statics carry state from SetParameters into the pixel pass, so each call must set
 		/// them before applying the table.
 		/// </summary>
 		private static int contrastDivisor;
@@ -23,13 +19,11 @@ namespace ImageEditLibrary
         /// <summary>
         /// Changes the saturation of the image
         /// </summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static System.Drawing.Bitmap ChangeSaturation(System.Drawing.Bitmap srcImage, int value)
 		{
 			return ChangeHueAndSaturation(srcImage, value, 0);
 		}
 		
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public unsafe static System.Drawing.Bitmap ChangeHueAndSaturation(System.Drawing.Image srcImage, int SaturationValue, int hueValue)
 		{
 			try {
@@ -45,8 +39,8 @@ namespace ImageEditLibrary
 				// row's pixels to the start of the next.
 				int iOffset = srcData.Stride - srcData.Width * 3;
 				int curLightness;
-				int curSat;
-				int curHue;
+				int y;
+				int x;
 				int iHue = 0;
 				
 				int iSat = 0;
@@ -54,7 +48,7 @@ namespace ImageEditLibrary
 				// 1024 is the fixed-point unit for the shift by 10 below. A value of 100 gives
 				// 1024 and leaves colours unchanged, 0 gives plain luminance, and 200 doubles each
 				// channel's distance from gray.
-				double SatPolare = SaturationValue * 1024d / 100d;
+				double saturationScale = SaturationValue * 1024d / 100d;
 				srcB = 0;
 				srcG = 0;
 				srcR = 0;
@@ -62,18 +56,18 @@ namespace ImageEditLibrary
 				unsafe
 				{
 					byte* b = (byte*)srcData.Scan0;
-					for (curSat = 0; curSat < srcData.Height; curSat++) {
-						for (curHue = 0; curHue < srcData.Width; curHue++) {
-							srcR = *b;
-							srcG = *((byte*)b + 1);
-							srcB = *((byte*)b + 2);
-							curLightness = Luminance(srcB, srcG, srcR);
+					for (y = 0; y < srcData.Height; y++) {
+						for (x = 0; x < srcData.Width; x++) {
+							srcB = *b;
+							srcG = *(b + 1);
+							srcR = *(b + 2);
+							curLightness = Luminance(srcR, srcG, srcB);
 							// Each channel moves away from or toward the pixel's luminance, then
 							// is clamped to 0 to 255.
-							srcB = CheckRange(curLightness * 1024 + (srcB - curLightness) * (int)SatPolare >> 10);
-							srcG = CheckRange(curLightness * 1024 + (srcG - curLightness) * (int)SatPolare >> 10);
-							srcR = CheckRange(curLightness * 1024 + (srcR - curLightness) * (int)SatPolare >> 10);
-							RGBMaxMinToHSL(srcB, srcG, srcR, ref iHue, ref iLig, ref iSat);
+							srcR = CheckRange(curLightness * 1024 + (srcR - curLightness) * (int)saturationScale >> 10);
+							srcG = CheckRange(curLightness * 1024 + (srcG - curLightness) * (int)saturationScale >> 10);
+							srcB = CheckRange(curLightness * 1024 + (srcB - curLightness) * (int)saturationScale >> 10);
+							RGBMaxMinToHSL(srcR, srcG, srcB, ref iHue, ref iSat, ref iLig);
 							// The hue shift is wrapped only once. A hueValue within -360 to 360
 							// keeps the result in 0 to 360, and HSLToRGB reduces 360 to 0.
 							iHue += hueValue;
@@ -87,11 +81,11 @@ namespace ImageEditLibrary
 							// Colours are rebuilt from HSL only when hue changes. A pure
 							// saturation edit keeps the clamped channels from above.
 							if (hueValue != 0) {
-								HSLToRGB(iHue, iLig, iSat, ref srcB, ref srcG, ref srcR);
+								HSLToRGB(iHue, iSat, iLig, ref srcR, ref srcG, ref srcB);
 							}
-							*b = (byte)srcR;
-							*((byte*)b + 1) = (byte)srcG;
-							*((byte*)b + 2) = (byte)srcB;
+							*b = (byte)srcB;
+							*(b + 1) = (byte)srcG;
+							*(b + 2) = (byte)srcR;
 							b += 3;
 						}
 						b += iOffset;
@@ -105,8 +99,7 @@ namespace ImageEditLibrary
 			}
 		}
 		
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		private static void SetParamer(int contrast, int brightness)
+		private static void SetParameters(int contrast, int brightness)
 		{
 			// Contrast maps to a ratio contrastFactor/contrastDivisor. Negative values shrink it
 			// below 1 (-50 gives 50/100). Positive values grow it (50 gives 100/50, a factor of
@@ -174,45 +167,41 @@ namespace ImageEditLibrary
         /// <summary>
         /// Check the range for bytes(0-255)
         /// </summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		private static byte CheckRange(int m_Value)
+		private static byte CheckRange(int value)
 		{
-			if (m_Value < 0) {
+			if (value < 0) {
 				return 0;
 			}
-			if (m_Value > 255) {
+			if (value > 255) {
 				return 255;
 			}
-			return (byte)m_Value;
+			return (byte)value;
 		}
 		
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static Bitmap ChangeContrast(Image srcImage, int value)
 		{
 			try {
-				SetParamer(value, 0);
+				SetParameters(value, 0);
 				return ApplyLookupTable(srcImage);
 			} catch (Exception ex) {
 				return null;
 			}
 		}
 		
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static Bitmap ChangeBrightness(Image srcImage, int value)
 		{
 			try {
-				SetParamer(0, value);
+				SetParameters(0, value);
 				return ApplyLookupTable(srcImage);
 			} catch (Exception ex) {
 				return null;
 			}
 		}
 		
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static Bitmap ChangeBrightnessAndContrast(Image srcImage, int brightness, int contrast)
 		{
 			try {
-				SetParamer(contrast, brightness);
+				SetParameters(contrast, brightness);
 				return ApplyLookupTable(srcImage);
 			} catch (Exception ex) {
 				return null;
@@ -222,7 +211,6 @@ namespace ImageEditLibrary
         /// <summary>
         /// Applies the brightness and contrast lookup table to the image
         /// </summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private unsafe static Bitmap ApplyLookupTable(Image srcImage)
 		{
 			try {
@@ -243,27 +231,26 @@ namespace ImageEditLibrary
 					System.Drawing.Color clr;
 					for (int i = 0; i < srcData.Height; i++) {
 						for (int j = 0; j < srcData.Width; j++) {
-							srcG = *b;
-							srcR = *((byte*)b + 1);
-							srcB = *((byte*)b + 2);
+							srcB = *b;
+							srcG = *(b + 1);
+							srcR = *(b + 2);
 							if (contrastDivisor == 0) {
 								// This is the same weighting as Luminance. It picks one gray value
 								// per pixel to index the table.
-								grayVal = (byte)(7471 * srcG + 38470 * srcR + 19595 * srcB >> 16);
+								grayVal = (byte)(7471 * srcB + 38470 * srcG + 19595 * srcR >> 16);
 								offset = lookupTable[grayVal];
 								// 4278190080 masks the top byte, the alpha position of a packed
 								// ARGB value. The gray result is then written into all three
 								// channels.
-								clr = Color.FromArgb((int)((srcB << 16 | srcR << 8 | srcG) & 4278190080L) | offset | offset << 8 | offset << 16);
+								clr = Color.FromArgb((int)((srcR << 16 | srcG << 8 | srcB) & 4278190080L) | offset | offset << 8 | offset << 16);
 								*b = clr.B;
-								*((byte*)b + 1) = clr.G;
-								*((byte*)b + 2) = clr.R;
+								*(b + 1) = clr.G;
+								*(b + 2) = clr.R;
 							} else {
-								grayVal = (byte)(7471 * srcG + 38470 * srcR + 19595 * srcB >> 16);
-								offset = lookupTable[grayVal];
-								*b = lookupTable[grayVal * 256 + srcG];
-								*((byte*)b + 1) = lookupTable[grayVal * 256 + srcR];
-								*((byte*)b + 2) = lookupTable[grayVal * 256 + srcB];
+								grayVal = (byte)(7471 * srcB + 38470 * srcG + 19595 * srcR >> 16);
+								*b = lookupTable[grayVal * 256 + srcB];
+								*(b + 1) = lookupTable[grayVal * 256 + srcG];
+								*(b + 2) = lookupTable[grayVal * 256 + srcR];
 							}
 							b += 3;
 						}
@@ -271,7 +258,7 @@ namespace ImageEditLibrary
 					}
 				}
 				bitmap.UnlockBits(srcData);
-				// The table is zeroed after each pass, so it must be rebuilt by SetParamer before
+				// The table is zeroed after each pass, so it must be rebuilt by SetParameters before
 				// the next use. Every public entry point does this.
 				Array.Clear(lookupTable, 0, lookupTable.Length);
 				return bitmap;
@@ -280,7 +267,6 @@ namespace ImageEditLibrary
 			}
 		}
 		
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static byte Luminance(int srcR, int srcG, int srcB)
 		{
 			// The weights sum to 65536, so the shift by 16 yields a weighted average that stays
@@ -291,7 +277,6 @@ namespace ImageEditLibrary
         /// <summary>
         /// RGB to HSL
         /// </summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static void RGBMaxMinToHSL(int srcR, int srcG, int srcB, ref int iHue, ref int iSat, ref int iLig)
 		{
 			double R;
@@ -303,21 +288,21 @@ namespace ImageEditLibrary
 			R = srcR / 255d;
 			G = srcG / 255d;
 			B = srcB / 255d;
-			double MaxVal = Math.Min(Math.Min(R, G), B);
-			double MinVal = Math.Max(Math.Max(R, G), B);
-			fLum = MinVal;
-			double Dis = MinVal - MaxVal;
-			if (MinVal == 0 || Dis == 0) {
+			double MinVal = Math.Min(Math.Min(R, G), B);
+			double MaxVal = Math.Max(Math.Max(R, G), B);
+			fLum = MaxVal;
+			double Dis = MaxVal - MinVal;
+			if (MaxVal == 0 || Dis == 0) {
 				fSat = 0;
 				fHue = 0;
 			} else {
 				// Saturation is the channel spread divided by the largest channel. It is 0 for
 				// black or any gray, where hue is also left at 0.
-				fSat = Dis / MinVal;
-				if (R == MinVal) {
+				fSat = Dis / MaxVal;
+				if (R == MaxVal) {
 					fHue = (G - B) / Dis;
 				} else {
-					if (G == MinVal) {
+					if (G == MaxVal) {
 						fHue = 2 + (B - R) / Dis;
 					} else {
 						fHue = 4 + (R - G) / Dis;
@@ -340,7 +325,6 @@ namespace ImageEditLibrary
         /// <summary>
         /// HSL to RGB
         /// </summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static void HSLToRGB(int h, int s, int l, ref int r, ref int g, ref int b)
 		{
 			double fR;
@@ -368,8 +352,7 @@ namespace ImageEditLibrary
 				p = L * (1 - S);
 				q = L * (1 - S * f);
 				t = L * (1 - S * (1 - f));
-				int switchExpr = I;
-				switch ( switchExpr) {
+				switch (I) {
 					case 0:
 					{
 						fR = L;
@@ -428,15 +411,14 @@ namespace ImageEditLibrary
         /// <summary>
         /// Change the brightness, contrast, Hue, Saturation of the image
         /// </summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public unsafe static System.Drawing.Bitmap EditImage(Image srcImage, int brightness, int contrast, int hueValue, int saturationValue)
 		{
             try
             {
-                SetParamer(contrast, brightness);
+                SetParameters(contrast, brightness);
                 try
                 {
-                    // This check runs after SetParamer, so the table is already built even when
+                    // This check runs after SetParameters, so the table is already built even when
                     // the method returns here.
                     if (srcImage == null)
                     {
@@ -463,22 +445,22 @@ namespace ImageEditLibrary
                             // at or below 100 pass through unchanged.
                             saturationValue = (saturationValue - 100) * 3 + 100;
                         }
-                        double SatPolare = saturationValue * 1024d / 100d;
+                        double saturationScale = saturationValue * 1024d / 100d;
                         int curLightness;
-                        int curSat;
-                        int curHue;
-                        for (curSat = 0; curSat < srcData.Height; curSat++)
+                        int y;
+                        int x;
+                        for (y = 0; y < srcData.Height; y++)
                         {
-                            for (curHue = 0; curHue < srcData.Width; curHue++)
+                            for (x = 0; x < srcData.Width; x++)
                             {
-                                srcR = *scan0;
+                                srcB = *scan0;
                                 srcG = *(scan0 + 1);
-                                srcB = *(scan0 + 2);
-                                curLightness = Luminance(srcB, srcG, srcR);
-                                srcB = CheckRange(curLightness * 1024 + (srcB - curLightness) * (int)SatPolare >> 10);
-                                srcG = CheckRange(curLightness * 1024 + (srcG - curLightness) * (int)SatPolare >> 10);
-                                srcR = CheckRange(curLightness * 1024 + (srcR - curLightness) * (int)SatPolare >> 10);
-                                RGBMaxMinToHSL(srcB, srcG, srcR, ref iHue, ref iLig, ref iSat);
+                                srcR = *(scan0 + 2);
+                                curLightness = Luminance(srcR, srcG, srcB);
+                                srcR = CheckRange(curLightness * 1024 + (srcR - curLightness) * (int)saturationScale >> 10);
+                                srcG = CheckRange(curLightness * 1024 + (srcG - curLightness) * (int)saturationScale >> 10);
+                                srcB = CheckRange(curLightness * 1024 + (srcB - curLightness) * (int)saturationScale >> 10);
+                                RGBMaxMinToHSL(srcR, srcG, srcB, ref iHue, ref iSat, ref iLig);
                                 iHue += hueValue;
                                 if (iHue < 0)
                                 {
@@ -490,27 +472,26 @@ namespace ImageEditLibrary
                                 }
                                 // Here HSLToRGB always runs, even with a zero hue shift, so values
                                 // pass through the integer HSL round trip.
-                                HSLToRGB(iHue, iLig, iSat, ref srcB, ref srcG, ref srcR);
+                                HSLToRGB(iHue, iSat, iLig, ref srcR, ref srcG, ref srcB);
                                 if (contrastDivisor == 0)
                                 {
-                                    grayVal = (byte)(7471 * srcR + 38470 * srcG + 19595 * srcB >> 16);
+                                    grayVal = (byte)(7471 * srcB + 38470 * srcG + 19595 * srcR >> 16);
                                     offset = lookupTable[grayVal];
-                                    clr = Color.FromArgb((int)((srcB << 16 | srcG << 8 | srcR) & 4278190080L) | offset | offset << 8 | offset << 16);
-                                    srcR = clr.B;
+                                    clr = Color.FromArgb((int)((srcR << 16 | srcG << 8 | srcB) & 4278190080L) | offset | offset << 8 | offset << 16);
+                                    srcB = clr.B;
                                     srcG = clr.G;
-                                    srcB = clr.R;
+                                    srcR = clr.R;
                                 }
                                 else
                                 {
-                                    grayVal = (byte)(7471 * srcR + 38470 * srcG + 19595 * srcB >> 16);
-                                    offset = lookupTable[grayVal];
-                                    srcR = lookupTable[grayVal * 256 + srcR];
-                                    srcG = lookupTable[grayVal * 256 + srcG];
+                                    grayVal = (byte)(7471 * srcB + 38470 * srcG + 19595 * srcR >> 16);
                                     srcB = lookupTable[grayVal * 256 + srcB];
+                                    srcG = lookupTable[grayVal * 256 + srcG];
+                                    srcR = lookupTable[grayVal * 256 + srcR];
                                 }
-                                *scan0 = CheckRange(srcR);
+                                *scan0 = CheckRange(srcB);
                                 *(scan0 + 1) = CheckRange(srcG);
-                                *(scan0 + 2) = CheckRange(srcB);
+                                *(scan0 + 2) = CheckRange(srcR);
                                 scan0 += 3;
                             }
                             scan0 += iOffset;
@@ -531,7 +512,6 @@ namespace ImageEditLibrary
             }
 		}
 		
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static Bitmap Flip(Image srcImage, RotateFlipType rotateType)
 		{
 			try {
