@@ -8,11 +8,9 @@ namespace AssemblyComparison
     /// </summary>
     sealed class AssemblyNameComparer : IComparer
 	{
-	    [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 	public AssemblyNameComparer()
 	{
 	}
-	    [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 	public int Compare(object x, object y)
 	{
 		// Nulls sort first. Non-null arguments must be Assembly instances.
