@@ -31,7 +31,7 @@ Public Class AudioVideoFilterSettings
         Private _H As String
         Private _X As String
         Private _Y As String
-        Private _Renderer As Boolean = False
+        Private _RenderSubtitle As Boolean = False
         ''' <summary>
         ''' These fields are Strings, and the Integer defaults are converted implicitly, so a new
         ''' instance holds "0" and "1" rather than numbers.
@@ -59,10 +59,10 @@ Public Class AudioVideoFilterSettings
 
         Public Property IsRenderSubtitle As Boolean
             Get
-                Return _Renderer
+                Return _RenderSubtitle
             End Get
             Set(value As Boolean)
-                _Renderer = value
+                _RenderSubtitle = value
             End Set
         End Property
 
@@ -383,7 +383,7 @@ Public Class AudioVideoFilterSettings
         ''' PPFlags starts at -1, the same value as INVALID, so a new instance reports no
         ''' postprocess flags until one is assigned.
         ''' </summary>
-        Private _p As Integer = -1
+        Private _PPFlags As Integer = -1
         Private _deMethod As DeInterlaceMethods
         Private _IsCrop As Boolean
         Private _FilterList As New Dictionary(Of String, Object)
@@ -515,10 +515,10 @@ Public Class AudioVideoFilterSettings
 
         Public Property PPFlags As Integer
             Get
-                Return _p
+                Return _PPFlags
             End Get
             Set(value As Integer)
-                _p = value
+                _PPFlags = value
             End Set
         End Property
 
