@@ -38,7 +38,7 @@ Module Example
                     Console.WriteLine("{0}: {1} x {2}", load.Method.Name, bitmap.Width, bitmap.Height)
                 Next
             Case "payloads"
-                AddHandler Progress, Sub(sender, e) Console.WriteLine("downloaded {0}", e.GetValue)
+                AddHandler Progress, Sub(sender, e) Console.WriteLine("downloaded {0}", e.Value)
                 RaiseEvent Progress(Nothing, New EventPayloads.ProgressEventArgs(4096))
                 Dim pair As Instancing.IStringPair = DirectCast(Instancing.InstanceRoot.Instance(), Instancing.InstanceRoot).CreateMapping("ext", "mp4")
                 Console.WriteLine("mapping {0} -> {1}", pair.First, pair.Second)

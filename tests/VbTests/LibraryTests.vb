@@ -68,7 +68,7 @@ Public Class PayloadTests
     <Fact>
     Public Sub ProgressReachesTheListener()
         Dim received As Long = -1
-        AddHandler Progress, Sub(sender, e) received = e.GetValue
+        AddHandler Progress, Sub(sender, e) received = e.Value
         RaiseEvent Progress(Me, New EventPayloads.ProgressEventArgs(5000000000L))
         Assert.Equal(5000000000L, received)
     End Sub

@@ -4,10 +4,10 @@ Namespace EventPayloads
 	''' </summary>
 	Friend Class ProgressEventArgs
 		Inherits System.EventArgs
-		Public Sub New(byval e as long)
-			GetValue = e
+		Public Sub New(byval count as long)
+			Value = count
 		End Sub
 		
-		Public Property GetValue As long
+		Public Property Value As long
 	End Class
 End Namespace

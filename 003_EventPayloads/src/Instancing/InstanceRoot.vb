@@ -11,8 +11,8 @@ Friend Class InstanceRoot
         Return DirectCast(InstanceRoot.InstanceHolder.GetInstance(), ContextBase)
     End Function
 
-    Public Function CreateMapping(ByVal e As String, ByVal o As String) As IStringPair
-        Return New StringPair(e, o)
+    Public Function CreateMapping(ByVal first As String, ByVal second As String) As IStringPair
+        Return New StringPair(first, second)
     End Function
 
     Private Class InstanceHolder
