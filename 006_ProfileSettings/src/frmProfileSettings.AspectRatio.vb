@@ -82,22 +82,22 @@ Partial Public Class frmProfileSettings
 
             ' A zero height makes the double quotient infinite or NaN, so Convert.ToDecimal throws
             ' and the catch yields category 0.
-            Dim division As Decimal = Convert.ToDecimal(Convert.ToDouble(width) / Convert.ToDouble(height))
+            Dim division As Decimal = Convert.ToDecimal(width / height)
 
             ' The quotient is formatted with the aspectRatio resource pattern and parsed back, both
             ' in the invariant culture, so its precision follows that pattern.
-            Dim divisionNumber As String = [String].Format(CultureInfo.InvariantCulture, ResourceStrings.aspectRatio, division)
+            Dim divisionNumber As String = String.Format(CultureInfo.InvariantCulture, ResourceStrings.aspectRatio, division)
             division = Decimal.Parse(divisionNumber, CultureInfo.InvariantCulture)
 
             ' Category 1 covers ratios strictly between 1.3 and 1.39 (4:3 is 1.333), 2 covers
             ' negative ratios, and 0 covers anything above 1.4 (16:9 is 1.778).
-            If Convert.ToDouble(division) > 1.3 And Convert.ToDouble(division) < 1.39 Then
+            If division > 1.3 And division < 1.39 Then
                 Return 1
             ElseIf division < 0 Then
                 Return 2
-            ElseIf Convert.ToDouble(division) > 1.4 Then
+            ElseIf division > 1.4 Then
                 Return 0
-            ElseIf Convert.ToDouble(division) > 1.7 And Convert.ToDouble(division) < 1.79 Then
+            ElseIf division > 1.7 And division < 1.79 Then
                 Return 3
             End If
         Catch ex As Exception
@@ -109,22 +109,19 @@ Partial Public Class frmProfileSettings
     End Function
 
     Private Sub SetHeightFromWidth(ByVal width As Integer, ByVal height As Integer, ByVal tb As TextBox)
-        'Assign textbox
-        Dim tbNewHeight As TextBox = tb
-
         'Calculate new height
         Dim adaptedheight As Decimal = width * 0.75
         ' The height is truncated, so 1280 gives 960 and 1285 gives 963.
         Dim adaptedheightInteger As Integer = Convert.ToInt32(Decimal.Truncate(adaptedheight))
         If adaptedheightInteger < 1 Then
             adaptedheightInteger = 1
-            tbNewHeight.Text = adaptedheightInteger.ToString
+            tb.Text = adaptedheightInteger.ToString
         Else
             ' Heights over 2000 leave the textbox unchanged.
             If adaptedheightInteger > 2000 Then
                 'Do nothing
             Else
-                tbNewHeight.Text = adaptedheightInteger.ToString
+                tb.Text = adaptedheightInteger.ToString
             End If
         End If
     End Sub
@@ -133,32 +130,32 @@ Partial Public Class frmProfileSettings
         Try
             Dim tb As TextBox = DirectCast(sender, TextBox)
 
-            Dim propWidth As Integer
+            Dim propHeight As Integer
 
             If tb.Text = "" Then
-                propWidth = 0
+                propHeight = 0
             Else
-                propWidth = Integer.Parse(tb.Text, CultureInfo.InvariantCulture)
+                propHeight = Integer.Parse(tb.Text, CultureInfo.InvariantCulture)
             End If
 
             ' Zero or over 2000 restores the last height, or 1080 when the last height is itself
             ' over 2000.
-            If propWidth > 2000 Or propWidth = 0 Then
+            If propHeight > 2000 Or propHeight = 0 Then
                 If _lastHeight > 2000 Then
                     tb.Text = 1080
-                    propWidth = 1080
+                    propHeight = 1080
                 Else
                     tb.Text = _lastHeight
-                    propWidth = _lastHeight
+                    propHeight = _lastHeight
                 End If
             End If
 
             ' Only height edits with the lock on recompute the width.
             If tb.Name = tbxProfileHeight.Name And cbxLockAspectRatio.Checked Then
                 Dim width As Integer = Integer.Parse(tbxProfileWidth.Text, CultureInfo.InvariantCulture)
-                If GetAspectRatioCategory(width, propWidth) = 0 Then
-                    SetWidthFromHeight(width, propWidth, tbxProfileWidth)
-                ElseIf GetAspectRatioCategory(width, propWidth) = 2 Then
+                If GetAspectRatioCategory(width, propHeight) = 0 Then
+                    SetWidthFromHeight(width, propHeight, tbxProfileWidth)
+                ElseIf GetAspectRatioCategory(width, propHeight) = 2 Then
                     tb.Text = _lastHeight
                 Else
                     'Do nothing
@@ -171,8 +168,6 @@ Partial Public Class frmProfileSettings
     End Sub
 
     Private Sub SetWidthFromHeight(ByVal width As Integer, ByVal height As Integer, ByVal tb As TextBox)
-        Dim tbNewWidth As TextBox = tb
-
         Dim adaptedwidth As Decimal = height / 0.75
         ' Convert.ToInt32 rounds rather than truncates, so 722 gives 963.
         Dim adaptedwidthInteger As Integer = Convert.ToInt32(adaptedwidth)
@@ -182,7 +177,7 @@ Partial Public Class frmProfileSettings
             If adaptedwidthInteger > 2000 Then
                 'Do nothing
             Else
-                tbNewWidth.Text = adaptedwidthInteger.ToString
+                tb.Text = adaptedwidthInteger.ToString
             End If
         End If
     End Sub

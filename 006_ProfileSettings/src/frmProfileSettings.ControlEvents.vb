@@ -170,7 +170,6 @@ Partial Public Class frmProfileSettings
     ''' <remarks></remarks>
     Private Sub ValidateCustomDimensions(ByVal sender As Object, ByVal e As System.EventArgs) Handles rbtnChangeDimensions.CheckedChanged
 
-        Dim saveProfileForm As New frmSaveProfile(Me)
         MessageBoxDialog = New CustomMessageBox
         MessageBoxDialog.StartPosition = FormStartPosition.CenterParent
 
@@ -183,12 +182,12 @@ Partial Public Class frmProfileSettings
                 'Case 2: The user changes the video compressor while the Change Dimensions radio button is selected.
 
                 MessageBoxDialog = New CustomMessageBox
-                Dim selectedContainer As Integer = cboProfileVideoCompressors.SelectedIndex
-                Dim selectedCodec As Integer = cboContainer.SelectedIndex
+                Dim selectedCodec As Integer = cboProfileVideoCompressors.SelectedIndex
+                Dim selectedContainer As Integer = cboContainer.SelectedIndex
 
                 ' An empty or unselected combo gives -1; leaving here also skips setting
                 ' IsSettingsChanged.
-                If selectedContainer < 0 Or selectedCodec < 0 Then Exit Sub
+                If selectedCodec < 0 Or selectedContainer < 0 Then Exit Sub
 
                 Dim codecNameV As String
                 Dim codecName As String
@@ -198,7 +197,7 @@ Partial Public Class frmProfileSettings
 
                 ' codecNameV is the internal name tested for "NO-VALUE" and "copy"; codecName is
                 ' the friendly name quoted in the warning.
-                codecNameV = CurrentFormatSettings.ContainerFormats(selectedCodec).VideoCodecs(selectedContainer).CodecName
+                codecNameV = CurrentFormatSettings.ContainerFormats(selectedContainer).VideoCodecs(selectedCodec).CodecName
                 codecName = CurrentFormatSettings.ContainerFormats(cboContainer.SelectedIndex).VideoCodecs(cboProfileVideoCompressors.SelectedIndex).CodecFriendlyName
                 profileName = CurrentFormatSettings.ProfileInfo.Name
                 formatName = CurrentFormatSettings.ProfileInfo.FormatName
@@ -354,7 +353,7 @@ Partial Public Class frmProfileSettings
 
 #Region " - Other Controls - "
 
-    Private Sub rbtnLockAspectRatio_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbxLockAspectRatio.CheckedChanged
+    Private Sub cbxLockAspectRatio_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbxLockAspectRatio.CheckedChanged
         IsInitializing = True
     End Sub
 
@@ -392,23 +391,23 @@ Partial Public Class frmProfileSettings
     ''' SelectionChangeCommitted fires only on user changes, not on programmatic SelectedIndex sets,
     ''' so filling the dialog does not mark these settings as changed.
     ''' </summary>
-    Private Sub OnSettingValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboProfileFrameRates.SelectionChangeCommitted
+    Private Sub OnFrameRateCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboProfileFrameRates.SelectionChangeCommitted
         IsSettingsChanged = True
     End Sub
-    Private Sub OnSettingTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboProfileAudioFrequency.SelectionChangeCommitted
+    Private Sub OnAudioFrequencyCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboProfileAudioFrequency.SelectionChangeCommitted
         IsSettingsChanged = True
     End Sub
-    Private Sub OnSettingCheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboProfileBitRate.SelectionChangeCommitted
+    Private Sub OnVideoBitRateCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboProfileBitRate.SelectionChangeCommitted
         IsSettingsChanged = True
     End Sub
-    Private Sub OnSettingSelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboProfileAudioBitRate.SelectionChangeCommitted
+    Private Sub OnAudioBitRateCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboProfileAudioBitRate.SelectionChangeCommitted
         IsSettingsChanged = True
     End Sub
-    Private Sub OnSettingIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rbtnMonoProfiles.CheckedChanged
+    Private Sub OnMonoCheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rbtnMonoProfiles.CheckedChanged
         IsSettingsChanged = True
     End Sub
 
-    Private Sub OnSettingClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboProfileAspectRatio.SelectionChangeCommitted
+    Private Sub OnAspectRatioCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboProfileAspectRatio.SelectionChangeCommitted
         IsSettingsChanged = True
 
     End Sub
@@ -424,7 +423,7 @@ Partial Public Class frmProfileSettings
         _isCustomProfile = False
     End Sub
 
-    Private Sub OnHelpRequested(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHelp.Click
+    Private Sub OnHelpClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHelp.Click
         ShowHelp()
     End Sub
 #End Region
@@ -434,28 +433,28 @@ Partial Public Class frmProfileSettings
     Private Sub ApplyDimensionFromBoxes(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbxProfileHeight.Leave, tbxProfileWidth.Leave
         'This is the event where we monitor the user-inputted values of the width and height given in the text boxes.
 
-        Dim selectedDimension() As String = DirectCast(CurrentFormatSettings.ContainerFormats(cboContainer.SelectedIndex).VideoCodecs(cboProfileVideoCompressors.SelectedIndex).VideoSize.Clone(), String())
-        Array.Sort(selectedDimension, New DimensionComparer)
+        Dim videoSizes() As String = DirectCast(CurrentFormatSettings.ContainerFormats(cboContainer.SelectedIndex).VideoCodecs(cboProfileVideoCompressors.SelectedIndex).VideoSize.Clone(), String())
+        Array.Sort(videoSizes, New DimensionComparer)
         ' Whatever DimensionComparer places first is used as the lower bound for the typed values.
-        Dim maxDimension As String = selectedDimension(0)
+        Dim minDimension As String = videoSizes(0)
 
         Try
-            Array.Clear(selectedDimension, 0, selectedDimension.Length)
+            Array.Clear(videoSizes, 0, videoSizes.Length)
         Catch ex As Exception
         End Try
 
-        'seperate the height and width values of max dimension
-        Dim maxWidth As Integer = CInt(maxDimension.Substring(0, maxDimension.IndexOf("x") - 1).Trim(Chr(0)))
-        Dim maxHeight As Integer = CInt(maxDimension.Substring(maxDimension.IndexOf("x") + 1).Trim(Chr(0)))
+        'seperate the height and width values of min dimension
+        Dim minWidth As Integer = CInt(minDimension.Substring(0, minDimension.IndexOf("x") - 1).Trim(Chr(0)))
+        Dim minHeight As Integer = CInt(minDimension.Substring(minDimension.IndexOf("x") + 1).Trim(Chr(0)))
 
         'seperate the height and width text values; an empty box counts as 0
         Dim currWidth As Integer = CInt(Val(Me.tbxProfileWidth.Text.Trim(Chr(0))))
         Dim currHeight As Integer = CInt(Val(Me.tbxProfileHeight.Text.Trim(Chr(0))))
 
         'If the custom dimension is smaller than the first listed dimension then reset the text.
-        If maxWidth > currWidth Or maxHeight > currHeight Then
-            Me.tbxProfileWidth.Text = maxWidth
-            Me.tbxProfileHeight.Text = maxHeight
+        If minWidth > currWidth Or minHeight > currHeight Then
+            Me.tbxProfileWidth.Text = minWidth
+            Me.tbxProfileHeight.Text = minHeight
         End If
 
         'check the comboVideoSize to ensure it's visual value is the same as the text.
@@ -509,7 +508,6 @@ Partial Public Class frmProfileSettings
     Private Sub OnDimensionKeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles tbxProfileHeight.KeyPress, tbxProfileWidth.KeyPress
 
         Dim txtBox As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        Dim c As Char = e.KeyChar
 
         ' Remember the last entered width and height
         If txtBox.Tag = "Width" And txtBox.Text.Length > 1 Then

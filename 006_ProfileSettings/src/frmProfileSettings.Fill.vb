@@ -40,7 +40,7 @@ Partial Public Class frmProfileSettings
     Private CurrentFormatSettings As FFConversionSettings.ProfileFormatSettings
 
     Private CustomProfileEntries As List(Of String)
-    Private CustomProfileCount2 As Integer
+    Private _customProfileCount As Integer
     Private CustomProfilePath As String
     Private _deviceImage As Image
     Private DvdDimensionText As String
@@ -72,16 +72,16 @@ Partial Public Class frmProfileSettings
 
     Public Property CustomProfileCount() As Integer
         Get
-            Return CustomProfileCount2
+            Return _customProfileCount
         End Get
 
         Set(ByVal value As Integer)
             ' Once a list is attached, the count always follows the list and the assigned value is
             ' dropped. The value is kept only when there is no list.
             If Not (IsNothing(CustomProfileEntries)) = True Then
-                CustomProfileCount2 = CustomProfileEntries.Count
+                _customProfileCount = CustomProfileEntries.Count
             Else
-                CustomProfileCount2 = value
+                _customProfileCount = value
             End If
         End Set
     End Property
@@ -231,8 +231,8 @@ Partial Public Class frmProfileSettings
                 Me.cboContainer.Visible = True
                 Me.lblContainerValue.Visible = False
             End If
-            For tmp As Integer = 0 To CurrentFormatSettings.ContainerFormats.Length - 1
-                Me.cboContainer.Items.Add(CurrentFormatSettings.ContainerFormats(tmp).Name)
+            For i As Integer = 0 To CurrentFormatSettings.ContainerFormats.Length - 1
+                Me.cboContainer.Items.Add(CurrentFormatSettings.ContainerFormats(i).Name)
             Next
             ' Container IDs are treated as 1-based: ID 1 selects index 0. An ID outside the list
             ' throws and is swallowed by the Catch below, leaving the rest of the form unfilled.
@@ -398,8 +398,8 @@ Partial Public Class frmProfileSettings
                 cboProfileVideoCompressors.Visible = True
                 lblProfileVideoCompressorsValue.Visible = False
             End If
-            For tmp As Integer = 0 To Me.CurrentFormatSettings.ContainerFormats(containerId).VideoCodecs.Length - 1
-                cboProfileVideoCompressors.Items.Add(Me.CurrentFormatSettings.ContainerFormats(containerId).VideoCodecs(tmp).CodecFriendlyName.ToString)
+            For i As Integer = 0 To Me.CurrentFormatSettings.ContainerFormats(containerId).VideoCodecs.Length - 1
+                cboProfileVideoCompressors.Items.Add(Me.CurrentFormatSettings.ContainerFormats(containerId).VideoCodecs(i).CodecFriendlyName)
             Next
             cboProfileVideoCompressors.SelectedItem = Me.CurrentFormatSettings.ContainerFormats(containerId).DefaultVideoCodec.CodecFriendlyName
 
@@ -425,8 +425,8 @@ Partial Public Class frmProfileSettings
                 lblProfileAudioCompressorsValue.Visible = False
             End If
 
-            For tmp As Integer = 0 To Me.CurrentFormatSettings.ContainerFormats(containerId).AudioCodecs.Length - 1
-                cboProfileAudioCompressors.Items.Add(Me.CurrentFormatSettings.ContainerFormats(containerId).AudioCodecs(tmp).CodecFriendlyName)
+            For i As Integer = 0 To Me.CurrentFormatSettings.ContainerFormats(containerId).AudioCodecs.Length - 1
+                cboProfileAudioCompressors.Items.Add(Me.CurrentFormatSettings.ContainerFormats(containerId).AudioCodecs(i).CodecFriendlyName)
             Next
             cboProfileAudioCompressors.SelectedItem = Me.CurrentFormatSettings.ContainerFormats(containerId).DefaultAudioCodec.CodecFriendlyName
 

@@ -138,7 +138,7 @@ Partial Public Class frmProfileSettings
     Private Sub AddCustomProfile(ByVal strItem As String)
         If Not IsNothing(CustomProfileList) Then
             CustomProfileList.Add(strItem)
-            CustomProfileCount2 = CustomProfileEntries.Count
+            _customProfileCount = CustomProfileEntries.Count
         End If
     End Sub
 #End Region
@@ -212,13 +212,13 @@ Partial Public Class frmProfileSettings
             Me.lblProfileName.Text = Me.CurrentFormatSettings.ProfileInfo.Name
             btnSaveProfile.Enabled = False
         Else
-            Dim objFrmSaveProfile As New frmSaveProfile(Me)
+            Dim saveProfileForm As New frmSaveProfile(Me)
             MessageBoxDialog = New CustomMessageDialog.CustomMessageBox
             MessageBoxDialog.StartPosition = FormStartPosition.CenterParent
             ' This is cleared before the dialog opens, so only a True set while the dialog runs
             ' leads into the save branch. The save form holds a reference to this form.
             isNewProfileCreated = False
-            objFrmSaveProfile.ShowDialog()
+            saveProfileForm.ShowDialog()
 
             If isNewProfileCreated Then
                 ReadSettingsFromUI()
@@ -227,7 +227,7 @@ Partial Public Class frmProfileSettings
                     Directory.CreateDirectory(CustomProfileDirectory)
                 End If
                 'Now save the Information
-                Me.EditedFormatSettings.ProfileInfo = BuildProfileInfo(objFrmSaveProfile.tbxProfileName.Text, objFrmSaveProfile.tbxProfileDescription.Text)
+                Me.EditedFormatSettings.ProfileInfo = BuildProfileInfo(saveProfileForm.tbxProfileName.Text, saveProfileForm.tbxProfileDescription.Text)
                 Dim customProfileFile As String = CustomProfilePath
                 ' If creating the profile throws, the error is shown, the button stays in Save As
                 ' mode and the profile does not count as created.
@@ -248,9 +248,9 @@ Partial Public Class frmProfileSettings
                     MessageBoxDialog.ShowDialog(ex.Message, Me.Text, Me, MessageBoxIcon.Error, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
                 End Try
             Else
-                objFrmSaveProfile.tbxProfileName.Focus()
+                saveProfileForm.tbxProfileName.Focus()
             End If
-            objFrmSaveProfile.Dispose()
+            saveProfileForm.Dispose()
         End If
 
     End Sub
@@ -258,12 +258,11 @@ Partial Public Class frmProfileSettings
     Private Function BuildProfileInfo(ByVal ProfileName As String, ByVal ProfileDescription As String) As FFConversionSettings.ProfileInformation
         Try
             Dim UIContainerIndex As Int32 = Me.cboContainer.SelectedIndex
-            Dim strProfileInfo As New ProfileInformation
-            ' The instance created above is replaced by the edited profile info. When that info
-            ' has no FormatDesc yet, the loaded profile's info is used instead.
-            strProfileInfo = Me.EditedFormatSettings.ProfileInfo
-            If IsNothing(strProfileInfo.FormatDesc) Then
-                strProfileInfo = Me.CurrentFormatSettings.ProfileInfo
+            ' This starts from the edited profile info. When that info has no FormatDesc yet, the
+            ' loaded profile's info is used instead.
+            Dim profileInfo As ProfileInformation = Me.EditedFormatSettings.ProfileInfo
+            If IsNothing(profileInfo.FormatDesc) Then
+                profileInfo = Me.CurrentFormatSettings.ProfileInfo
             End If
 
             If String.IsNullOrEmpty(ProfileDescription) Then
@@ -273,27 +272,27 @@ Partial Public Class frmProfileSettings
                 ' video, Description(0) is left as it was.
                 If Me.EditedFormatSettings.ProfileInfo.HasVideo And Me.EditedFormatSettings.ProfileInfo.HasAudio Then
                     If Me.EditedFormatSettings.ProfileInfo.Name.StartsWith("Custom") Then
-                        strProfileInfo.Description(0) = Me.EditedFormatSettings.ProfileInfo.Name & ", " & Me.EditedFormatSettings.ContainerFormats(UIContainerIndex).DefaultVideoCodec.VideoSize & "," & Me.EditedFormatSettings.ContainerFormats(UIContainerIndex).DefaultVideoCodec.FrameRate & " fps"
-                        strProfileInfo.Description(0) = strProfileInfo.Description(0) & ", " & Me.EditedFormatSettings.ContainerFormats(UIContainerIndex).DefaultAudioCodec.SamplingRate & " Hz," & Me.EditedFormatSettings.ContainerFormats(UIContainerIndex).DefaultAudioCodec.BitRate & " kbps"
+                        profileInfo.Description(0) = Me.EditedFormatSettings.ProfileInfo.Name & ", " & Me.EditedFormatSettings.ContainerFormats(UIContainerIndex).DefaultVideoCodec.VideoSize & "," & Me.EditedFormatSettings.ContainerFormats(UIContainerIndex).DefaultVideoCodec.FrameRate & " fps"
+                        profileInfo.Description(0) = profileInfo.Description(0) & ", " & Me.EditedFormatSettings.ContainerFormats(UIContainerIndex).DefaultAudioCodec.SamplingRate & " Hz," & Me.EditedFormatSettings.ContainerFormats(UIContainerIndex).DefaultAudioCodec.BitRate & " kbps"
                     Else
-                        strProfileInfo.Description(0) = "Profile Description" & Me.EditedFormatSettings.ProfileInfo.Name & ", " & Me.EditedFormatSettings.ContainerFormats(UIContainerIndex).DefaultVideoCodec.VideoSize & "," & Me.EditedFormatSettings.ContainerFormats(UIContainerIndex).DefaultVideoCodec.FrameRate & " fps"
-                        strProfileInfo.Description(0) = strProfileInfo.Description(0) & ", " & Me.EditedFormatSettings.ContainerFormats(UIContainerIndex).DefaultAudioCodec.SamplingRate & " Hz," & Me.EditedFormatSettings.ContainerFormats(UIContainerIndex).DefaultAudioCodec.BitRate & " kbps"
+                        profileInfo.Description(0) = "Profile Description" & Me.EditedFormatSettings.ProfileInfo.Name & ", " & Me.EditedFormatSettings.ContainerFormats(UIContainerIndex).DefaultVideoCodec.VideoSize & "," & Me.EditedFormatSettings.ContainerFormats(UIContainerIndex).DefaultVideoCodec.FrameRate & " fps"
+                        profileInfo.Description(0) = profileInfo.Description(0) & ", " & Me.EditedFormatSettings.ContainerFormats(UIContainerIndex).DefaultAudioCodec.SamplingRate & " Hz," & Me.EditedFormatSettings.ContainerFormats(UIContainerIndex).DefaultAudioCodec.BitRate & " kbps"
 
                     End If
                 ElseIf Me.EditedFormatSettings.ProfileInfo.HasVideo Then
-                    strProfileInfo.Description(0) = "Profile Description" & Me.EditedFormatSettings.ContainerFormats(UIContainerIndex).Extension & "," & Me.EditedFormatSettings.ContainerFormats(UIContainerIndex).DefaultVideoCodec.VideoSize & "," & Me.EditedFormatSettings.ContainerFormats(UIContainerIndex).DefaultVideoCodec.FrameRate
+                    profileInfo.Description(0) = "Profile Description" & Me.EditedFormatSettings.ContainerFormats(UIContainerIndex).Extension & "," & Me.EditedFormatSettings.ContainerFormats(UIContainerIndex).DefaultVideoCodec.VideoSize & "," & Me.EditedFormatSettings.ContainerFormats(UIContainerIndex).DefaultVideoCodec.FrameRate
                 End If
                 ' FormatDesc always mirrors Description(0), whether it was generated here or
                 ' supplied by the caller.
-                strProfileInfo.FormatDesc = strProfileInfo.Description(0)
+                profileInfo.FormatDesc = profileInfo.Description(0)
             Else
-                strProfileInfo.Description(0) = ProfileDescription
-                strProfileInfo.FormatDesc = ProfileDescription
+                profileInfo.Description(0) = ProfileDescription
+                profileInfo.FormatDesc = ProfileDescription
             End If
-            strProfileInfo.FormatName = Me.CurrentFormatSettings.ProfileInfo.FormatName
-            strProfileInfo.Name = ProfileName
-            strProfileInfo.ID = 1
-            Return strProfileInfo
+            profileInfo.FormatName = Me.CurrentFormatSettings.ProfileInfo.FormatName
+            profileInfo.Name = ProfileName
+            profileInfo.ID = 1
+            Return profileInfo
 
         Catch ex As Exception
             ' Any failure returns Nothing, and the callers assign that straight into ProfileInfo.
@@ -319,7 +318,7 @@ Partial Public Class frmProfileSettings
 
 #Region "Ok Button Event Handler"
 
-    Private Sub OnFormClosing(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOk.Click
+    Private Sub OnOkClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOk.Click
         If isNewProfileCreated OrElse atleastOneProfileCreated Then
             CurrentFormatSettings = EditedFormatSettings
             lastSelectedProfile.SelectedDeviceType = EnumProfileFormatType.My_Profile
@@ -346,7 +345,7 @@ Partial Public Class frmProfileSettings
 #Region " Cancel Button Event Handler"
 
 
-    Private Sub OnCloseClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCancel.Click
+    Private Sub OnCancelClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         ' The aspect ratio combobox is removed before closing whenever it is visible.
         If cboProfileAspectRatio.Visible Then
             RemoveAspectRatioCombobox()
@@ -355,13 +354,13 @@ Partial Public Class frmProfileSettings
     End Sub
 #End Region
 
-#Region "cboContainer Event Handler"
+#Region "cboProfileVideoCompressors Event Handler"
 
 
     Private Sub OnVideoCompressorChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cboProfileVideoCompressors.SelectedIndexChanged
 
         Dim videoCodecsIndex As Int32 = Me.cboProfileVideoCompressors.SelectedIndex
-        Dim containerIndex As Object = Me.cboContainer.SelectedIndex
+        Dim containerIndex As Int32 = Me.cboContainer.SelectedIndex
 
         ' Either combobox reports -1 when it has no selection, for example while its items are
         ' being refilled. Nothing can be indexed then.

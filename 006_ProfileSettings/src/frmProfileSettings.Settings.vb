@@ -15,26 +15,26 @@ Partial Public Class frmProfileSettings
     ''' </summary>
     Public Sub ReadSettingsFromUI()
         Try
-            Dim new_profiles_container As Integer
+            Dim containerIndex As Integer
 
-            Dim newProfileEl As New ProfileInformation
+            Dim newProfileInfo As ProfileInformation
 
             Dim currSetting As New CurrentSetting
 
 
             'Replace default container with the new selected one
-            new_profiles_container = (cboContainer.SelectedIndex)
+            containerIndex = cboContainer.SelectedIndex
 
-            newProfileEl = CurrentFormatSettings.ProfileInfo
+            newProfileInfo = CurrentFormatSettings.ProfileInfo
             EditedFormatSettings = CurrentFormatSettings
 
             ' DefaultContainerID is one-based while the combo index is zero-based, so index 0
             ' gives ID 1. The same offset is used for ContainerID when saving.
-            newProfileEl.DefaultContainerID = new_profiles_container + 1
+            newProfileInfo.DefaultContainerID = containerIndex + 1
 
             If gbxVideoSettings.Visible = True Then
 
-                newProfileEl.HasVideo = True
+                newProfileInfo.HasVideo = True
 
                 _videoCodecSettings.CodecFriendlyName = cboProfileVideoCompressors.Text
                 _videoCodecSettings.CodecName = cboProfileVideoCompressors.Text
@@ -43,7 +43,7 @@ Partial Public Class frmProfileSettings
                 _videoCodecSettings.FrameRate = cboProfileFrameRates.Text
                 _videoCodecSettings.AspectRatio = ReadAspectRatioFromSettingsDialog()
 
-                If cboProfileVideoDimensions.Text.Equals("CUSTOM") Then
+                If cboProfileVideoDimensions.Text.Equals(_customVideoDimensions) Then
 
                     _videoCodecSettings.VideoSize = tbxProfileWidth.Text & ResourceStrings.profileDimensionsSeperator & tbxProfileHeight.Text
 
@@ -58,18 +58,18 @@ Partial Public Class frmProfileSettings
 
                 End If
                 Dim i As Integer
-                Dim BlnDimExist As Boolean = False
+                Dim sizeExists As Boolean = False
 
 
                 ' This is an exact string match against the codec's known sizes. Only a size not
                 ' already listed makes the list get rebuilt below.
-                For i = 0 To EditedFormatSettings.ContainerFormats(new_profiles_container).VideoCodecs(cboProfileVideoCompressors.SelectedIndex).VideoSize.Length - 1
-                    If EditedFormatSettings.ContainerFormats(new_profiles_container).VideoCodecs(cboProfileVideoCompressors.SelectedIndex).VideoSize(i).Equals(cboProfileVideoDimensions.Text) Then
-                        BlnDimExist = True
+                For i = 0 To EditedFormatSettings.ContainerFormats(containerIndex).VideoCodecs(cboProfileVideoCompressors.SelectedIndex).VideoSize.Length - 1
+                    If EditedFormatSettings.ContainerFormats(containerIndex).VideoCodecs(cboProfileVideoCompressors.SelectedIndex).VideoSize(i).Equals(cboProfileVideoDimensions.Text) Then
+                        sizeExists = True
                         Exit For
                     End If
                 Next
-                If BlnDimExist = False Then
+                If sizeExists = False Then
                     Dim SizesArray(cboProfileVideoDimensions.Items.Count - 1) As String
                     Dim j As Integer
 
@@ -81,25 +81,25 @@ Partial Public Class frmProfileSettings
 
                     ' This replaces the codec's size list with every combo item sorted by
                     ' DimensionComparer, "CUSTOM" included.
-                    CurrentFormatSettings.ContainerFormats(new_profiles_container).VideoCodecs(cboProfileVideoCompressors.SelectedIndex).VideoSize = SizesArray
+                    CurrentFormatSettings.ContainerFormats(containerIndex).VideoCodecs(cboProfileVideoCompressors.SelectedIndex).VideoSize = SizesArray
                 End If
-                EditedFormatSettings.ContainerFormats(new_profiles_container).VideoCodecs = CurrentFormatSettings.ContainerFormats(new_profiles_container).VideoCodecs
+                EditedFormatSettings.ContainerFormats(containerIndex).VideoCodecs = CurrentFormatSettings.ContainerFormats(containerIndex).VideoCodecs
 
                 Dim k As Integer
                 ' This maps the friendly name to the codec name. There is no Exit For, so the last
                 ' match wins. With no match, CodecName keeps the combo text set above.
-                For k = 0 To CurrentFormatSettings.ContainerFormats(new_profiles_container).VideoCodecs.Length - 1
-                    If CurrentFormatSettings.ContainerFormats(new_profiles_container).VideoCodecs(k).CodecFriendlyName = cboProfileVideoCompressors.Text Then
-                        _videoCodecSettings.CodecName = CurrentFormatSettings.ContainerFormats(new_profiles_container).VideoCodecs(k).CodecName
+                For k = 0 To CurrentFormatSettings.ContainerFormats(containerIndex).VideoCodecs.Length - 1
+                    If CurrentFormatSettings.ContainerFormats(containerIndex).VideoCodecs(k).CodecFriendlyName = cboProfileVideoCompressors.Text Then
+                        _videoCodecSettings.CodecName = CurrentFormatSettings.ContainerFormats(containerIndex).VideoCodecs(k).CodecName
                     End If
                 Next
 
-                EditedFormatSettings.ContainerFormats(new_profiles_container).DefaultVideoCodec = _videoCodecSettings
+                EditedFormatSettings.ContainerFormats(containerIndex).DefaultVideoCodec = _videoCodecSettings
 
 
                 ' Indexing VideoCodecs by the combo's SelectedIndex assumes the combo lists the
                 ' codecs in the same order as VideoCodecs.
-                EditedFormatSettings.ContainerFormats(new_profiles_container).VideoCodecs(cboProfileVideoCompressors.SelectedIndex).DefaultVideoCodecSettings = _videoCodecSettings
+                EditedFormatSettings.ContainerFormats(containerIndex).VideoCodecs(cboProfileVideoCompressors.SelectedIndex).DefaultVideoCodecSettings = _videoCodecSettings
 
                 If rbtnChangeDimensions.Checked = True Then
                     currSetting.isChangeDimensions = True
@@ -119,7 +119,7 @@ Partial Public Class frmProfileSettings
 
             If gbxAudioSettings.Visible = True Then
 
-                newProfileEl.HasAudio = True
+                newProfileInfo.HasAudio = True
 
                 _audioCodecSettings.CodecFriendlyName = cboProfileAudioCompressors.Text
                 _audioCodecSettings.BitRate = cboProfileAudioBitRate.Text
@@ -148,24 +148,24 @@ Partial Public Class frmProfileSettings
 
                 ' The audio codec list is copied over before the friendly-name lookup, in the same
                 ' way as for video.
-                EditedFormatSettings.ContainerFormats(new_profiles_container).AudioCodecs = CurrentFormatSettings.ContainerFormats(new_profiles_container).AudioCodecs
+                EditedFormatSettings.ContainerFormats(containerIndex).AudioCodecs = CurrentFormatSettings.ContainerFormats(containerIndex).AudioCodecs
                 Dim k As Integer
-                For k = 0 To CurrentFormatSettings.ContainerFormats(new_profiles_container).AudioCodecs.Length - 1
-                    If CurrentFormatSettings.ContainerFormats(new_profiles_container).AudioCodecs(k).CodecFriendlyName = cboProfileAudioCompressors.Text Then
-                        _audioCodecSettings.CodecName = CurrentFormatSettings.ContainerFormats(new_profiles_container).AudioCodecs(k).CodecName
+                For k = 0 To CurrentFormatSettings.ContainerFormats(containerIndex).AudioCodecs.Length - 1
+                    If CurrentFormatSettings.ContainerFormats(containerIndex).AudioCodecs(k).CodecFriendlyName = cboProfileAudioCompressors.Text Then
+                        _audioCodecSettings.CodecName = CurrentFormatSettings.ContainerFormats(containerIndex).AudioCodecs(k).CodecName
                     End If
                 Next
 
-                EditedFormatSettings.ContainerFormats(new_profiles_container).DefaultAudioCodec = _audioCodecSettings
+                EditedFormatSettings.ContainerFormats(containerIndex).DefaultAudioCodec = _audioCodecSettings
 
 
-                EditedFormatSettings.ContainerFormats(new_profiles_container).AudioCodecs(cboProfileAudioCompressors.SelectedIndex).DefaultAudioCodecSettings = _audioCodecSettings
+                EditedFormatSettings.ContainerFormats(containerIndex).AudioCodecs(cboProfileAudioCompressors.SelectedIndex).DefaultAudioCodecSettings = _audioCodecSettings
             End If
 
             ' The edited profile is always saved as frmCustomProfileDet, whatever type it was
             ' opened as.
-            newProfileEl.ProfileType = ProfiledFormatType.EnumProfileFormatType.frmCustomProfileDet
-            EditedFormatSettings.ProfileInfo = newProfileEl
+            newProfileInfo.ProfileType = ProfiledFormatType.EnumProfileFormatType.frmCustomProfileDet
+            EditedFormatSettings.ProfileInfo = newProfileInfo
         Catch ex As Exception
 
         End Try
@@ -180,51 +180,50 @@ Partial Public Class frmProfileSettings
     Public Sub SaveChangedProfileSetting()
         Try
 
-            Dim currsettng As New CurrentSetting
+            Dim currSetting As New CurrentSetting
             Dim profileOptions As New PersistenceSettings.PersistenceSettings.Dimensions
-            Dim tempProfileSettings As New ProfileFormatSettings
 
-            currsettng.extension = CurrentFormatSettings.ContainerFormats(cboContainer.SelectedIndex).Extension
-            currsettng.containerType = CurrentFormatSettings.ContainerFormats(cboContainer.SelectedIndex).Type
-            currsettng.containerName = cboContainer.Text
+            currSetting.extension = CurrentFormatSettings.ContainerFormats(cboContainer.SelectedIndex).Extension
+            currSetting.containerType = CurrentFormatSettings.ContainerFormats(cboContainer.SelectedIndex).Type
+            currSetting.containerName = cboContainer.Text
 
             If CurrentFormatSettings.ProfileInfo.HasAudio = True Then
 
 
                 ' With the invariant culture a dot is the decimal separator in any user locale.
                 ' Text that is not a number throws, and the method ends with nothing saved.
-                currsettng.audioBitrate = Decimal.Parse(cboProfileAudioBitRate.Text, CultureInfo.InvariantCulture)
+                currSetting.audioBitrate = Decimal.Parse(cboProfileAudioBitRate.Text, CultureInfo.InvariantCulture)
 
-                currsettng.audioCodecName = cboProfileAudioCompressors.Text
-                currsettng.audioCodec = CurrentFormatSettings.ContainerFormats(cboContainer.SelectedIndex).AudioCodecs(cboProfileAudioCompressors.SelectedIndex).CodecName
+                currSetting.audioCodecName = cboProfileAudioCompressors.Text
+                currSetting.audioCodec = CurrentFormatSettings.ContainerFormats(cboContainer.SelectedIndex).AudioCodecs(cboProfileAudioCompressors.SelectedIndex).CodecName
 
                 If cboProfileChannels.Visible Then
                     If cboProfileChannels.SelectedIndex = 0 Then
-                        currsettng.channels = -1
+                        currSetting.channels = -1
                     ElseIf cboProfileChannels.SelectedIndex = 1 Then
-                        currsettng.channels = 2
+                        currSetting.channels = 2
 
                     ElseIf cboProfileChannels.SelectedIndex = 2 Then
-                        currsettng.channels = 6
+                        currSetting.channels = 6
                     End If
 
                 Else
                     ' Unlike ReadSettingsFromUI, anything but Mono is stored as 2 channels here.
                     If rbtnMonoProfiles.Checked Then
-                        currsettng.channels = 1
+                        currSetting.channels = 1
                     Else
-                        currsettng.channels = 2
+                        currSetting.channels = 2
                     End If
                 End If
 
-                currsettng.frequencyRate = Decimal.Parse(cboProfileAudioFrequency.Text, CultureInfo.InvariantCulture)
+                currSetting.frequencyRate = Decimal.Parse(cboProfileAudioFrequency.Text, CultureInfo.InvariantCulture)
             End If
 
             If CurrentFormatSettings.ProfileInfo.HasVideo = True Then
-                currsettng.frameRate = Decimal.Parse(cboProfileFrameRates.Text, CultureInfo.InvariantCulture)
-                currsettng.videoBitrate = Decimal.Parse(cboProfileBitRate.Text, CultureInfo.InvariantCulture)
-                currsettng.videoCodecName = cboProfileVideoCompressors.Text
-                currsettng.videoCodec = CurrentFormatSettings.ContainerFormats(cboContainer.SelectedIndex).VideoCodecs(cboProfileVideoCompressors.SelectedIndex).CodecName
+                currSetting.frameRate = Decimal.Parse(cboProfileFrameRates.Text, CultureInfo.InvariantCulture)
+                currSetting.videoBitrate = Decimal.Parse(cboProfileBitRate.Text, CultureInfo.InvariantCulture)
+                currSetting.videoCodecName = cboProfileVideoCompressors.Text
+                currSetting.videoCodec = CurrentFormatSettings.ContainerFormats(cboContainer.SelectedIndex).VideoCodecs(cboProfileVideoCompressors.SelectedIndex).CodecName
 
                 profileOptions.isAspectLocked = cbxLockAspectRatio.CheckState
 
@@ -233,20 +232,20 @@ Partial Public Class frmProfileSettings
                     profileOptions.isKeepSource = True
                     profileOptions.isCustomSelected = False
 
-                    currsettng.videoSize = cboProfileVideoDimensions.Text
+                    currSetting.videoSize = cboProfileVideoDimensions.Text
                     ' KeepDVDDimension is true only when source dimensions are kept on a
                     ' frmCustomProfileTEMPLATE profile.
                     If CurrentFormatSettings.ProfileInfo.ProfileType = ProfiledFormatType.EnumProfileFormatType.frmCustomProfileTEMPLATE Then
-                        currsettng.KeepDVDDimension = True
+                        currSetting.KeepDVDDimension = True
 
                     Else
-                        currsettng.KeepDVDDimension = False
+                        currSetting.KeepDVDDimension = False
                     End If
                 Else
                     profileOptions.isKeepSource = False
                     profileOptions.isCustomSelected = True
-                    currsettng.videoSize = tbxProfileWidth.Text & ResourceStrings.profileDimensionsSeperator & tbxProfileHeight.Text
-                    currsettng.KeepDVDDimension = False
+                    currSetting.videoSize = tbxProfileWidth.Text & ResourceStrings.profileDimensionsSeperator & tbxProfileHeight.Text
+                    currSetting.KeepDVDDimension = False
                 End If
 
                 profileOptions.videoDimension_Index = cboProfileVideoDimensions.SelectedIndex
@@ -257,15 +256,13 @@ Partial Public Class frmProfileSettings
                     profileOptions.height = Integer.Parse(tbxProfileHeight.Text, CultureInfo.InvariantCulture)
                     profileOptions.width = Integer.Parse(tbxProfileWidth.Text, CultureInfo.InvariantCulture)
                 End If
-                currsettng.aspectRatio = ReadAspectRatioFromSettingsDialog()
+                currSetting.aspectRatio = ReadAspectRatioFromSettingsDialog()
             End If
             ' These two flags are copied from CurrentSettings, not read from the radio button or
             ' check box, so they carry whatever was stored there before this call.
-            currsettng.isChangeDimensions = CurrentFormatSettings.CurrentSettings.isChangeDimensions
-            currsettng.isLockAspectRatio = CurrentFormatSettings.CurrentSettings.isLockAspectRatio
-            tempProfileSettings = CurrentFormatSettings
-            tempProfileSettings.CurrentSettings = currsettng
-            CurrentFormatSettings = tempProfileSettings
+            currSetting.isChangeDimensions = CurrentFormatSettings.CurrentSettings.isChangeDimensions
+            currSetting.isLockAspectRatio = CurrentFormatSettings.CurrentSettings.isLockAspectRatio
+            CurrentFormatSettings.CurrentSettings = currSetting
 
             ' lastSelectedProfile is created on first save, so CheckForPreviousSettings has
             ' nothing to restore before a save.
@@ -393,7 +390,7 @@ Partial Public Class frmProfileSettings
                             ' "CUSTOM". The list is then re-sorted with DimensionComparer and the
                             ' size selected again by value.
                             If Not cboProfileVideoDimensions.SelectedItem = lastSelectedProfile.CurrentSettings.videoSize Then
-                                cboProfileVideoDimensions.Items.Insert(cboProfileVideoDimensions.Items.IndexOf("CUSTOM"), lastSelectedProfile.CurrentSettings.videoSize)
+                                cboProfileVideoDimensions.Items.Insert(cboProfileVideoDimensions.Items.IndexOf(_customVideoDimensions), lastSelectedProfile.CurrentSettings.videoSize)
 
                                 Dim SizesArray(cboProfileVideoDimensions.Items.Count - 1) As String
 
@@ -505,7 +502,7 @@ Partial Public Class frmProfileSettings
 
     ''' <summary>
     ''' Sorts the listed sizes by width with DimensionComparer, as elsewhere in this class, so
-    ''' "320x240" comes before "640x480" and "1280x720", and "CUSTOM" stays last.
+    ''' "320 x 240" comes before "640 x 480" and "1280 x 720", and "CUSTOM" stays last.
     ''' </summary>
     Public Sub SortDimensionsCombobox()
         Try
