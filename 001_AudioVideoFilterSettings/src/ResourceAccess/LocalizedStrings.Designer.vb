@@ -19,7 +19,7 @@ Namespace ResourceAccess
         '  Returns the cached ResourceManager instance used by this class.
         '</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend ReadOnly Property ResourceManagerInstance() As Global.System.Resources.ResourceManager
+        Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
                 If Object.ReferenceEquals(resourceMan, Nothing) Then
                     Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("My.AudioVideoFilterSettings.Properties.Resources", GetType(LocalizedStrings).Assembly)
